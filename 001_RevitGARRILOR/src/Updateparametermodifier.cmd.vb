@@ -1,0 +1,41 @@
+Imports System
+Imports Autodesk.Revit
+Imports Autodesk.Revit.ApplicationServices
+Imports Autodesk.Revit.Attributes
+Imports Autodesk.Revit.DB
+Imports Autodesk.Revit.UI
+Imports Autodesk.Revit.UI.Selection
+
+<Autodesk.Revit.Attributes.Transaction(Autodesk.Revit.Attributes.TransactionMode.Manual)>
+<Autodesk.Revit.Attributes.Regeneration(Autodesk.Revit.Attributes.RegenerationOption.Manual)>
+<Autodesk.Revit.Attributes.Journaling(Autodesk.Revit.Attributes.JournalingMode.NoCommandData)>
+Public Class Updateparametermodifier
+    Implements IExternalCommand
+
+    Public Function Execute(ByVal revit As ExternalCommandData, ByRef message As String, ByVal elements As ElementSet) As Result Implements IExternalCommand.Execute
+        Dim Result As Result
+        Dim Inquiry As Integer
+        Inquiry = GetInquiry()
+        If Inquiry = 3 Then
+            Exit Function
+        End If
+        Dim ClassName As String = "Revit.GARRILOR.parametermodifier"
+
+        Dim UpdaterPath As String = GetType(Updateparametermodifier).Assembly.Location.Replace("2016Bridge.dll", "2016ParameterXfmr.dll")
+        Dim FormGraphPath As String = GetType(Updateparametermodifier).Assembly.Location.Replace("2016Bridge.dll", "2016FormGraph.dll")
+
+        Dim myCommonRoutines As New CommonRoutines
+        Dim NetworkDLLPath, NetworkFormGraphPath As String
+        NetworkDLLPath = myCommonRoutines.GetNetworkPathForDll("2016ParameterXfmr.dll")
+        NetworkFormGraphPath = myCommonRoutines.GetNetworkPathForDll("2016FormGraph.dll")
+
+        GetFileUpdates(UpdaterPath, NetworkDLLPath)
+        GetFileUpdates(FormGraphPath, NetworkFormGraphPath)
+
+        Dim RevitAddIn As Reflection.Assembly = Reflection.Assembly.LoadFrom(UpdaterPath)
+        Dim UpdatingApp As Object = RevitAddIn.CreateInstance(ClassName)
+
+        Result = UpdatingApp.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, UpdatingApp, {revit, "RFProjects", elements})
+        Execute = Result
+    End Function
+End Class

@@ -1,0 +1,53 @@
+Partial Class ElementTagger
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ListBoxPresets As System.Windows.Forms.ListBox
+    Friend WithEvents CheckedListBoxTags As System.Windows.Forms.CheckedListBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents CurrentTemplateFileBox As System.Windows.Forms.ComboBox
+    Friend WithEvents TemplateBrowseButton As System.Windows.Forms.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents RadioButtonCurrentSelection As System.Windows.Forms.RadioButton
+    Friend WithEvents CheckBoxOnlyUntagged As System.Windows.Forms.CheckBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents ButtonCheckNone As System.Windows.Forms.Button
+    Friend WithEvents ButtonCheckAll As System.Windows.Forms.Button
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents ButtonApplyTags As System.Windows.Forms.Button
+    Friend WithEvents ComboBoxCategory As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBoxTagType As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBoxOffsetFrom As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBoxUnits As System.Windows.Forms.ComboBox
+    Friend WithEvents ButtonSelectSample As System.Windows.Forms.Button
+    Friend WithEvents TextBoxOffsetX As System.Windows.Forms.TextBox
+    Friend WithEvents ComboBoxOffsetXOperation As System.Windows.Forms.ComboBox
+    Friend WithEvents TextBoxOffsetXParameter As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents TextBoxOffsetY As System.Windows.Forms.TextBox
+    Friend WithEvents ComboBoxOffsetYOperation As System.Windows.Forms.ComboBox
+    Friend WithEvents TextBoxOffsetYParameter As System.Windows.Forms.TextBox
+    Friend WithEvents CheckBoxRelativeRotation As System.Windows.Forms.CheckBox
+    Friend WithEvents ButtonSaveToPreset As System.Windows.Forms.Button
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents ComboBoxOrientation As System.Windows.Forms.ComboBox
+    Friend WithEvents RadioButtonFreeEnd As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonAttachedEnd As System.Windows.Forms.RadioButton
+    Friend WithEvents CheckBoxLeader As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxOnlyTagIf As System.Windows.Forms.CheckBox
+    Friend WithEvents LabelParam1 As System.Windows.Forms.Label
+    Friend WithEvents TextBoxParam1 As System.Windows.Forms.TextBox
+    Friend WithEvents ComboBoxCompareOperator1 As System.Windows.Forms.ComboBox
+    Friend WithEvents TextBoxValueToCheck1 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxValueToCheck2 As System.Windows.Forms.TextBox
+    Friend WithEvents ComboBoxCompareOperator2 As System.Windows.Forms.ComboBox
+End Class
