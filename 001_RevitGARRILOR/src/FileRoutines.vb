@@ -3,7 +3,7 @@ Imports System
 Imports System.Linq
 
 
-Module FileRoutines
+Public Module FileRoutines
     Const VersionYear As Integer = 2016
     Const Yearnum = 16
 
@@ -64,6 +64,32 @@ Module FileRoutines
         Return myStatus
     End Function
     Public Sub GetFileUpdates(UpdaterPath As String, NetworkDLLPath As String)
-
+        If NetworkDLLPath = "" OrElse Not File.Exists(NetworkDLLPath) Then Exit Sub
+        If File.Exists(UpdaterPath) Then
+            If File.GetLastWriteTime(NetworkDLLPath) <= File.GetLastWriteTime(UpdaterPath) Then Exit Sub
+            If FileInUse(UpdaterPath) Then Exit Sub
+        End If
+        File.Copy(NetworkDLLPath, UpdaterPath, True)
     End Sub
+
+    'Writes the versions ini with the versions the updater assumes when it has none
+    Public Sub CreateNewUpdateIni()
+        Dim UpdatesFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\RFTools Files\Updates\"
+        Directory.CreateDirectory(UpdatesFolder)
+        File.WriteAllLines(UpdatesFolder & "Updates" & VersionYear & ".ini", {"[2016ParameterXfmr]=1.0.0", "[2016AddIns]=1.0.0", "[2016Bridge]=1.0.0", "[2016FormGraph]=1.0.0", "[2016Ribbon]=1.0.0"})
+    End Sub
+
+    'Replaces the value of [ParameterName]= in the ini, or adds the line; creates the ini when missing
+    Public Function WriteorCreateValueAndIni(IniFilePath As String, ParameterName As String, ValueToWrite As String) As Boolean
+        Dim Lines As New List(Of String)
+        If File.Exists(IniFilePath) Then Lines.AddRange(File.ReadAllLines(IniFilePath))
+        Dim ParameterIndex As Integer = Lines.FindIndex(Function(Line) InStr(Line, "[" & ParameterName & "]=", CompareMethod.Text) > 0)
+        If ParameterIndex = -1 Then
+            Lines.Add("[" & ParameterName & "]=" & ValueToWrite)
+        Else
+            Lines(ParameterIndex) = "[" & ParameterName & "]=" & ValueToWrite
+        End If
+        File.WriteAllLines(IniFilePath, Lines, System.Text.Encoding.Unicode)
+        Return True
+    End Function
 End Module
