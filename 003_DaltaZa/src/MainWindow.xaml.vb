@@ -134,7 +134,7 @@ Class MainWindow
         Dim UpdatePath As String
         Dim AppsDataPath As String
         AppsDataPath = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-        UpdatePath = AppsDataPath & "\BradeRia Files\Updates\"
+        UpdatePath = AppsDataPath & "\RFTools Files\Updates\"
         My.Computer.FileSystem.CreateDirectory(UpdatePath)
         Dim UpdateIniFile As String
 
@@ -233,7 +233,7 @@ TryAgain:
                 End If
 
                 If Not AltMethod Then
-                    If File.Exists(AppsDataPath & "\BradeRia Files\Updates\2016UpdatedLibraries\2016Bridge.dll") Or File.Exists("C:\BradeRia\2016UpdatedLibraries\2016Bridge.dll") Then
+                    If File.Exists(AppsDataPath & "\RFTools Files\Updates\2016UpdatedLibraries\2016Bridge.dll") Or File.Exists("C:\RFTools\2016UpdatedLibraries\2016Bridge.dll") Then
                         AltMethod = True
                         GoTo TryAgain
                     End If
@@ -300,7 +300,7 @@ TryAgain:
                 If UpdateCancelled Then Exit Sub
                 Try
                     My.Computer.FileSystem.CreateDirectory(InstallDir)
-                    If AltMethod Then My.Computer.FileSystem.CreateDirectory(AppsDataPath & "\BradeRia Files\Updates\2016UpdatedLibraries\")
+                    If AltMethod Then My.Computer.FileSystem.CreateDirectory(AppsDataPath & "\RFTools Files\Updates\2016UpdatedLibraries\")
                 Catch ex As Exception
 
                 End Try
@@ -312,10 +312,10 @@ retest:
                     Dim AltFilePath As String
                     Dim StdFilePath As String
                     StdFilePath = InstallDir & FileToUpdate
-                    AltFilePath = AppsDataPath & "\BradeRia Files\Updates\2016UpdatedLibraries\" & FileToUpdate
+                    AltFilePath = AppsDataPath & "\RFTools Files\Updates\2016UpdatedLibraries\" & FileToUpdate
                     'If the AddIn isn't running out of All Users then load from the alterantive drive, DON'T for the ribbon though
                     If (AltMethod Or File.Exists(AltFilePath)) AndAlso Not FileToUpdate.Contains("2016Ribbon") Then
-                        StdFilePath = AppsDataPath & "\BradeRia Files\Updates\2016UpdatedLibraries\" & FileToUpdate
+                        StdFilePath = AppsDataPath & "\RFTools Files\Updates\2016UpdatedLibraries\" & FileToUpdate
                     End If
 
                     If File.Exists(StdFilePath) Or AltMethod Then
