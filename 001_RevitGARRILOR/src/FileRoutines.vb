@@ -52,6 +52,7 @@ Public Module FileRoutines
 
     End Function 'Ends FileInuse() function
 
+#If Not DALTAZA Then 'the updater compiles this file in alone, without the licence component
     Function GetInquiry() As Integer
         Dim myStatus As Integer
 
@@ -63,6 +64,7 @@ Public Module FileRoutines
 
         Return myStatus
     End Function
+#End If
     Public Sub GetFileUpdates(UpdaterPath As String, NetworkDLLPath As String)
         If NetworkDLLPath = "" OrElse Not File.Exists(NetworkDLLPath) Then Exit Sub
         If File.Exists(UpdaterPath) Then
