@@ -17,4 +17,17 @@ Public Class BridgeCommandTests
         Assert.Contains("status 3", Status)
         Assert.DoesNotContain(AppDomain.CurrentDomain.GetAssemblies(), Function(Loaded) Loaded.GetName().Name = "2016AddIns")
     End Sub
+
+    <Fact>
+    Sub UpdateAshraeViewerRunsThePlugInAndReturnsItsResult()
+        Dim Shown As String = Nothing
+        WhenShown(Of Form)(Sub(Dialog)
+                               Shown = Dialog.Text
+                               Dialog.Close()
+                           End Sub)
+        Dim Result = New UpdateAshraeViewer().Execute(New ExternalCommandData(New UIApplication(New Document())), "", New ElementSet())
+
+        Assert.Equal(Autodesk.Revit.UI.Result.Succeeded, Result)
+        Assert.Equal("ASHRAE Viewer", Shown)
+    End Sub
 End Class
