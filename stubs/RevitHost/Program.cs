@@ -30,6 +30,7 @@ static class Program
         {
             var controlled = new UIControlledApplication("2016");
             Console.WriteLine("OnStartup: " + Run(() => app.OnStartup(controlled)));
+            controlled.PrintRibbon(Console.Out);
             Console.WriteLine("OnShutdown: " + Run(() => app.OnShutdown(controlled)));
             return 0;
         }
