@@ -272,73 +272,82 @@ namespace Revit.GARRILOR
 
                     if (result == DialogResult.Yes)
                     {
-                        //generate the web updater from within this dll and write it to disk
-
-                        try
-                        {
-
-                            string filenameTheWebUpdater = UpdatesFolder + "2016DaltaZa.exe";
-
-                            if (filenameTheWebUpdater.Contains("C:"))
-                            {
-                                try
-                                {
-                                    System.IO.File.WriteAllBytes(filenameTheWebUpdater, Revit.GARRILOR.Ribbon.Properties.Resources._2016DaltaZa);
-                                }
-                                catch (Exception)
-                                {
-                                    System.IO.Directory.CreateDirectory(@"C:\Temp\");
-                                    filenameTheWebUpdater = @"C:\Temp\2016DaltaZa.exe";
-                                    System.IO.File.WriteAllBytes(filenameTheWebUpdater, Revit.GARRILOR.Ribbon.Properties.Resources._2016DaltaZa);
-                                }
-                            }
-                            else
-                            {
-                                try
-                                {
-                                    System.IO.Directory.CreateDirectory(@"C:\Temp\");
-                                    filenameTheWebUpdater = @"C:\Temp\2016DaltaZa.exe";
-                                    System.IO.File.WriteAllBytes(filenameTheWebUpdater, Revit.GARRILOR.Ribbon.Properties.Resources._2016DaltaZa);
-                                }
-                                catch (Exception)
-                                {
-                                    filenameTheWebUpdater = UpdatesFolder + "2016DaltaZa.exe";
-                                    System.IO.File.WriteAllBytes(filenameTheWebUpdater, Revit.GARRILOR.Ribbon.Properties.Resources._2016DaltaZa);
-                                }
-                            }
-
-                            string TheRibbonLocation = typeof(GARRILORRibbon).Assembly.Location.Replace("2016Ribbon.dll", "2016Ribbon.dll");
-
-                            bool CheckForUpdatesCopy = false;
-
-                            ProcessStartInfo startInfo = new ProcessStartInfo();
-                            startInfo.UseShellExecute = true;
-                            startInfo.FileName = filenameTheWebUpdater;
-
-                            if (CheckForUpdatesCopy == false)
-                            {
-                                try
-                                {
-                                    Process.Start(startInfo);
-                                }
-                                catch (Exception)
-                                {
-                                    startInfo.Verb = "";
-                                    Process.Start(startInfo);
-                                }
-
-                            }
-                        }
-                        catch (Exception)
-                        {
-                        }
-
+                        WriteAndStartWebUpdater(UpdatesFolder);
                     }
                 }
                 #endregion
             }
 
             return Autodesk.Revit.UI.Result.Succeeded;
+        }
+
+
+        /// <summary>
+        /// Writes the web updater from within this dll to disk and starts it.
+        /// </summary>
+        /// <param name="UpdatesFolder">The folder My Documents\RFTools Files\Updates\.</param>
+        internal static void WriteAndStartWebUpdater(string UpdatesFolder)
+        {
+            //generate the web updater from within this dll and write it to disk
+
+            try
+            {
+
+                string filenameTheWebUpdater = UpdatesFolder + "2016DaltaZa.exe";
+
+                if (filenameTheWebUpdater.Contains("C:"))
+                {
+                    try
+                    {
+                        System.IO.File.WriteAllBytes(filenameTheWebUpdater, Revit.GARRILOR.Ribbon.Properties.Resources._2016DaltaZa);
+                    }
+                    catch (Exception)
+                    {
+                        System.IO.Directory.CreateDirectory(@"C:\Temp\");
+                        filenameTheWebUpdater = @"C:\Temp\2016DaltaZa.exe";
+                        System.IO.File.WriteAllBytes(filenameTheWebUpdater, Revit.GARRILOR.Ribbon.Properties.Resources._2016DaltaZa);
+                    }
+                }
+                else
+                {
+                    try
+                    {
+                        System.IO.Directory.CreateDirectory(@"C:\Temp\");
+                        filenameTheWebUpdater = @"C:\Temp\2016DaltaZa.exe";
+                        System.IO.File.WriteAllBytes(filenameTheWebUpdater, Revit.GARRILOR.Ribbon.Properties.Resources._2016DaltaZa);
+                    }
+                    catch (Exception)
+                    {
+                        filenameTheWebUpdater = UpdatesFolder + "2016DaltaZa.exe";
+                        System.IO.File.WriteAllBytes(filenameTheWebUpdater, Revit.GARRILOR.Ribbon.Properties.Resources._2016DaltaZa);
+                    }
+                }
+
+                string TheRibbonLocation = typeof(GARRILORRibbon).Assembly.Location.Replace("2016Ribbon.dll", "2016Ribbon.dll");
+
+                bool CheckForUpdatesCopy = false;
+
+                ProcessStartInfo startInfo = new ProcessStartInfo();
+                startInfo.UseShellExecute = true;
+                startInfo.FileName = filenameTheWebUpdater;
+
+                if (CheckForUpdatesCopy == false)
+                {
+                    try
+                    {
+                        Process.Start(startInfo);
+                    }
+                    catch (Exception)
+                    {
+                        startInfo.Verb = "";
+                        Process.Start(startInfo);
+                    }
+
+                }
+            }
+            catch (Exception)
+            {
+            }
         }
 
 
