@@ -38,8 +38,10 @@ namespace Autodesk.Revit.UI
 
     public class UIDocument
     {
-        public UIDocument(Document document) { Document = document; }
+        public UIDocument(Document document) { Document = document; Selection = new global::Autodesk.Revit.UI.Selection.Selection(document); }
         public Document Document { get; }
+        public View ActiveView { get => Document.ActiveView; set => Document.ActiveView = value; }
+        public global::Autodesk.Revit.UI.Selection.Selection Selection { get; }
     }
 
     /// <summary>Revit's task dialog, shown here as a message box.</summary>

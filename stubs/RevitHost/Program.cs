@@ -40,6 +40,7 @@ static class Program
         var data = new ExternalCommandData(new UIApplication(document));
         Console.WriteLine("Result: " + Run(() => command.Execute(data, ref message, new ElementSet())));
         if (message != "") Console.WriteLine("Message: " + message);
+        ModelFile.WriteTags(document, Console.Out);
         return 0;
     }
 
