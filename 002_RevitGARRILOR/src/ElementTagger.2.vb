@@ -49,7 +49,7 @@ Partial Public Class ElementTagger
             ' An existing ini may still lack the key. An empty result leads to the same default
             ' choice used when there is no ini, and that choice is written back so later starts
             ' read it directly.
-            MyTemplatesFilePath = FileRoutines.ReadValueFromIni("ElementTaggerTemplatePath", ThisIniPath)
+            MyTemplatesFilePath = FileRoutines.GetValueFromUpdateIni("ElementTaggerTemplatePath", ThisIniPath)
             If MyTemplatesFilePath = "" Then
                 If System.Environment.UserDomainName.ToUpper.Contains("GARNETRA") Or System.Environment.UserDomainName.ToUpper = "TT" Then
                     ' The domain decides between two network copies. If the chosen copy is not
@@ -105,7 +105,7 @@ Partial Public Class ElementTagger
         End If
 
         ' Kept under its own key so that the combo box can offer the last two templates.
-        Dim MyPreviousTemplatePath As String = FileRoutines.ReadValueFromIni("ElementTaggerTemplatePreviousPath", ThisIniPath)
+        Dim MyPreviousTemplatePath As String = FileRoutines.GetValueFromUpdateIni("ElementTaggerTemplatePreviousPath", ThisIniPath)
 
         'Populate the CurrentTemplateFileBox ComboBox with the last two templates opened
         CurrentTemplateFileBox.Items.Clear()

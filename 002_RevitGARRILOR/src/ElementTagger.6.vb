@@ -281,9 +281,9 @@ Partial Public Class ElementTagger
             End Try
             Dim XDistance As Double
             Dim XParameterValue As String
-            ' XDistance combines ParamX, converted to feet, with an optional element parameter. An
-            ' unknown operand leaves it at 0, and a failed lookup leaves the converted offset
-            ' alone.
+            ' XDistance combines ParamX, converted to feet, with an optional element parameter, and
+            ' becomes the X offset of the tag point. An unknown operand leaves it at 0, and a
+            ' failed lookup leaves the converted offset alone.
             If CurrentTagCreationProperty.OffsetXParameter = "" Then
                 XDistance = ConvertSelectedUnitsToFeet(CurrentTagCreationProperty.OffsetUnits, ParamX)
             Else
@@ -307,6 +307,7 @@ Partial Public Class ElementTagger
                     XDistance = ConvertSelectedUnitsToFeet(CurrentTagCreationProperty.OffsetUnits, ParamX)
                 End Try
             End If
+            ParamX = XDistance
 
         Catch ex As Exception
             ' A failed conversion here sets the offset to zero; the rest of the point calculation
@@ -362,11 +363,12 @@ Partial Public Class ElementTagger
                         YDistance = ConvertSelectedUnitsToFeet(CurrentTagCreationProperty.OffsetUnits, ParamY) / YParameterValue * CurrentTagCreationProperty.Yfactor
                     End If
                 Catch ex As Exception
-                    ' If the Y parameter lookup or arithmetic fails, YDistance takes ParamY
-                    ' unchanged.
-                    YDistance = ParamY
+                    ' If the Y parameter lookup or arithmetic fails, YDistance takes the converted
+                    ' offset alone, as for X.
+                    YDistance = ConvertSelectedUnitsToFeet(CurrentTagCreationProperty.OffsetUnits, ParamY)
                 End Try
             End If
+            ParamY = YDistance
 
         Catch ex As Exception
             ParamY = 0
