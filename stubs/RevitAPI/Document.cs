@@ -143,8 +143,7 @@ namespace Autodesk.Revit.DB
     public class Transaction
     {
         readonly Document document;
-        public Transaction(Document document, string name) { this.document = document; Name = name; }
-        public string Name { get; }
+        public Transaction(Document document, string name) { this.document = document; }
 
         public TransactionStatus Start()
         {
@@ -164,11 +163,10 @@ namespace Autodesk.Revit.DB
     {
         readonly List<Document> items = new List<Document>();
         internal DocumentSet(Document document) { items.Add(document); }
-        public int Size => items.Count;
         public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 
-    public enum LanguageType { Unknown = -1, English_USA = 0, German, Spanish, French, Italian, Dutch }
+    public enum LanguageType { Unknown = -1, English_USA = 0 }
 }
 
 namespace Autodesk.Revit.ApplicationServices
@@ -215,7 +213,7 @@ namespace Autodesk.Revit.Creation
             var tag = new IndependentTag
             {
                 Category = tagCategory, TypeId = type.Id, OwnerViewId = dbView.Id, TaggedLocalElementId = elemToTag.Id,
-                TagHeadPosition = pnt, TagOrientation = tagOrientation, HasLeader = addLeader,
+                TagHeadPosition = pnt, HasLeader = addLeader,
             };
             document.AddElement(tag);
             return tag;

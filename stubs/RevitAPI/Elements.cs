@@ -7,7 +7,7 @@ using System.Linq;
 
 namespace Autodesk.Revit.DB
 {
-    public class ElementId : IComparable<ElementId>
+    public class ElementId
     {
         public ElementId(int id) { IntegerValue = id; }
         public ElementId(BuiltInCategory id) { IntegerValue = (int)id; }
@@ -15,7 +15,6 @@ namespace Autodesk.Revit.DB
         public static ElementId InvalidElementId => new ElementId(-1);
         public override bool Equals(object obj) => obj is ElementId other && other.IntegerValue == IntegerValue;
         public override int GetHashCode() => IntegerValue;
-        public int CompareTo(ElementId other) => IntegerValue.CompareTo(other.IntegerValue);
         public override string ToString() => IntegerValue.ToString();
         public static bool operator ==(ElementId a, ElementId b) => ReferenceEquals(a, null) ? ReferenceEquals(b, null) : a.Equals(b);
         public static bool operator !=(ElementId a, ElementId b) => !(a == b);
@@ -126,10 +125,9 @@ namespace Autodesk.Revit.DB
     {
         public ElementId TaggedLocalElementId { get; internal set; }
         public XYZ TagHeadPosition { get; set; }
-        public TagOrientation TagOrientation { get; set; }
         public bool HasLeader { get; set; }
         public LeaderEndCondition LeaderEndCondition { get; set; } = LeaderEndCondition.Free;
-        public override string Name { get => Document.GetElement(TypeId)?.Name ?? ""; set { } }
+        public override string Name => Document.GetElement(TypeId)?.Name ?? "";
     }
 
     public abstract class Location { }
@@ -160,10 +158,7 @@ namespace Autodesk.Revit.DB
         internal object Value;
         public Definition Definition { get; internal set; }
         public StorageType StorageType { get; internal set; }
-        public bool HasValue => Value != null;
         public string AsString() => StorageType == StorageType.String ? (string)Value : null;
-        public double AsDouble() => StorageType == StorageType.Double ? (double)Value : 0;
-        public int AsInteger() => StorageType == StorageType.Integer ? (int)Value : 0;
 
         public string AsValueString()
         {

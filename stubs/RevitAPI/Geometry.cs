@@ -23,7 +23,6 @@ namespace Autodesk.Revit.DB
         public static XYZ operator +(XYZ a, XYZ b) => new XYZ(a.X + b.X, a.Y + b.Y, a.Z + b.Z);
         public static XYZ operator -(XYZ a, XYZ b) => new XYZ(a.X - b.X, a.Y - b.Y, a.Z - b.Z);
         public static XYZ operator *(XYZ a, double f) => new XYZ(a.X * f, a.Y * f, a.Z * f);
-        public override string ToString() => "(" + X + ", " + Y + ", " + Z + ")";
     }
 
     /// <summary>A rotation (three basis vectors) and a translation (Origin).</summary>
@@ -33,7 +32,6 @@ namespace Autodesk.Revit.DB
         public XYZ BasisY { get; set; } = XYZ.BasisY;
         public XYZ BasisZ { get; set; } = XYZ.BasisZ;
         public XYZ Origin { get; set; } = XYZ.Zero;
-        public static Transform Identity => new Transform();
 
         /// <summary>Turns by angle (radians, right-handed) about the axis through point.</summary>
         public static Transform CreateRotationAtPoint(XYZ axis, double angle, XYZ point)
@@ -64,7 +62,6 @@ namespace Autodesk.Revit.DB
         public static Line CreateBound(XYZ endpoint1, XYZ endpoint2) => new Line(endpoint1, endpoint2);
         public override bool IsBound => true;
         public override XYZ GetEndPoint(int index) => index == 0 ? start : end;
-        public XYZ Direction => (end - start).Normalize();
     }
 
     /// <summary>A full circle (unbound): it has a centre and no end points.</summary>

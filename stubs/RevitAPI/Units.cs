@@ -15,7 +15,7 @@ namespace Autodesk.Revit.DB
     public class FormatOptions
     {
         public FormatOptions(DisplayUnitType displayUnits) { DisplayUnits = displayUnits; }
-        public DisplayUnitType DisplayUnits { get; set; }
+        public DisplayUnitType DisplayUnits { get; }
     }
 
     public class Units
