@@ -45,17 +45,7 @@ Public Class CircuitTagPlacer
     End Sub
 
     Private Sub TagButton_Click(sender As Object, e As EventArgs) Handles TagButton.Click
-        Dim MyView As View = MyDoc.ActiveView
-        Dim Fixtures As IList(Of Element) = New FilteredElementCollector(MyDoc, MyView.Id).WherePasses(New ElementCategoryFilter(BuiltInCategory.OST_ElectricalFixtures)).WhereElementIsNotElementType.ToElements
-        Dim MyTransaction As New Transaction(MyDoc, "Electrical Fixture Tagger")
-        MyTransaction.Start()
-        For Each Fixture As Element In Fixtures
-            Dim FixtureLocation As LocationPoint = TryCast(Fixture.Location, LocationPoint)
-            If FixtureLocation Is Nothing Then Continue For
-            Dim NewTag As IndependentTag = MyDoc.Create.NewTag(MyView, Fixture, False, TagMode.TM_ADDBY_CATEGORY, TagOrientation.Horizontal, FixtureLocation.Point)
-            NewTag.ChangeTypeId(TagTypeIds(ComboBoxTagType.SelectedIndex))
-        Next
-        MyTransaction.Commit()
+        MultiTag.TagFixtures(MyDoc, BuiltInCategory.OST_ElectricalFixtures, TagTypeIds(ComboBoxTagType.SelectedIndex), "Electrical Fixture Tagger")
         DialogResult = DialogResult.OK
         Close()
     End Sub

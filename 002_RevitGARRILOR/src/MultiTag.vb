@@ -10,7 +10,6 @@ Public Class MultiTag
 
     Public Function Execute(revit As ExternalCommandData, ByRef message As String, elements As ElementSet) As Result Implements IExternalCommand.Execute
         Dim MyDoc As Document = revit.Application.ActiveUIDocument.Document
-        Dim MyView As View = MyDoc.ActiveView
 
         Dim TagTypes As IList(Of Element) = New FilteredElementCollector(MyDoc).OfClass(GetType(FamilySymbol)).WherePasses(New ElementCategoryFilter(BuiltInCategory.OST_LightingFixtureTags)).ToElements
         If TagTypes.Count = 0 Then
@@ -18,17 +17,23 @@ Public Class MultiTag
             Return Result.Cancelled
         End If
 
-        Dim Fixtures As IList(Of Element) = New FilteredElementCollector(MyDoc, MyView.Id).WherePasses(New ElementCategoryFilter(BuiltInCategory.OST_LightingFixtures)).WhereElementIsNotElementType.ToElements
-        Dim MyTransaction As New Transaction(MyDoc, "Light Fixture Tagger")
+        TagFixtures(MyDoc, BuiltInCategory.OST_LightingFixtures, TagTypes(0).Id, "Light Fixture Tagger")
+        Return Result.Succeeded
+    End Function
+
+    'Tags each element of the category in the active view at its location point, with the tag type given
+    Friend Shared Sub TagFixtures(MyDoc As Document, FixtureCategory As BuiltInCategory, TagTypeId As ElementId, TransactionName As String)
+        Dim MyView As View = MyDoc.ActiveView
+        Dim Fixtures As IList(Of Element) = New FilteredElementCollector(MyDoc, MyView.Id).WherePasses(New ElementCategoryFilter(FixtureCategory)).WhereElementIsNotElementType.ToElements
+        Dim MyTransaction As New Transaction(MyDoc, TransactionName)
         MyTransaction.Start()
         For Each Fixture As Element In Fixtures
             Dim FixtureLocation As LocationPoint = TryCast(Fixture.Location, LocationPoint)
             If FixtureLocation Is Nothing Then Continue For
             Dim NewTag As IndependentTag = MyDoc.Create.NewTag(MyView, Fixture, False, TagMode.TM_ADDBY_CATEGORY, TagOrientation.Horizontal, FixtureLocation.Point)
-            NewTag.ChangeTypeId(TagTypes(0).Id)
+            NewTag.ChangeTypeId(TagTypeId)
         Next
         MyTransaction.Commit()
-        Return Result.Succeeded
-    End Function
+    End Sub
 
 End Class
