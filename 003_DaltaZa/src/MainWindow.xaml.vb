@@ -346,27 +346,27 @@ retest:
                         Try
                             File.Copy(UpdatePath & FileToUpdate, StdFilePath, True)
                             If FileToUpdate.Contains("2016ParameterXfmr") Then
-                                WriteValueToIni(UpdateIniFile, "2016ParameterXfmr", WebVersion_ParameterXfmr)
+                                WriteorCreateValueAndIni(UpdateIniFile, "2016ParameterXfmr", WebVersion_ParameterXfmr)
                                 GoTo doneupdatingthisone
                             End If
 
                             If FileToUpdate.Contains("2016AddIns") Then
-                                WriteValueToIni(UpdateIniFile, "2016AddIns", WebVersion_AddIns)
+                                WriteorCreateValueAndIni(UpdateIniFile, "2016AddIns", WebVersion_AddIns)
                                 GoTo doneupdatingthisone
                             End If
 
                             If FileToUpdate.Contains("2016Bridge") Then
-                                WriteValueToIni(UpdateIniFile, "2016Bridge", WebVersion_Bridge)
+                                WriteorCreateValueAndIni(UpdateIniFile, "2016Bridge", WebVersion_Bridge)
                                 GoTo doneupdatingthisone
                             End If
 
                             If FileToUpdate.Contains("2016FormGraph") Then
-                                WriteValueToIni(UpdateIniFile, "2016FormGraph", WebVersion_FormGraph)
+                                WriteorCreateValueAndIni(UpdateIniFile, "2016FormGraph", WebVersion_FormGraph)
                                 GoTo doneupdatingthisone
                             End If
 
                             If FileToUpdate.Contains("2016Ribbon") Then
-                                WriteValueToIni(UpdateIniFile, "2016Ribbon", WebVersion_Ribbon)
+                                WriteorCreateValueAndIni(UpdateIniFile, "2016Ribbon", WebVersion_Ribbon)
                                 GoTo doneupdatingthisone
                             End If
 
@@ -382,7 +382,7 @@ retest:
                                             MsgBox("Tools have been updated, but the ribbon interface has not.  You may need administrator privileges to update this file." & vbCrLf & vbCrLf & "You will not be asked to update this file until the next updated version." & vbCrLf & vbCrLf & "THIS UPDATER WILL NOW RETRY THE FILE UPDATE AS ADMINISTRATOR." & vbCrLf & vbCrLf & "You may also try re-installing the latest version of the application from www.addin-vendor.example" & vbCrLf & vbCrLf & ex.Message)
 
                                             If Not PerformForceUpdate Then
-                                                WriteValueToIni(UpdateIniFile, "2016Ribbon", WebVersion_Ribbon)
+                                                WriteorCreateValueAndIni(UpdateIniFile, "2016Ribbon", WebVersion_Ribbon)
                                                 Dim AppPath As String = My.Application.Info.DirectoryPath & "\" & My.Application.Info.AssemblyName & ".exe"
 
                                                 Dim RibbonUACStartInfo As New ProcessStartInfo
@@ -395,7 +395,7 @@ retest:
                                             End If
                                         End If
 
-                                        WriteValueToIni(UpdateIniFile, "2016Ribbon", WebVersion_Ribbon)
+                                        WriteorCreateValueAndIni(UpdateIniFile, "2016Ribbon", WebVersion_Ribbon)
                                     Else
                                         If Not QuietInstall Then MsgBox("There was an error updating the file " & FileToUpdate & ".  Try running the Update again or contact support@addin-vendor.example if the problem persists.  You may also try re-installing the latest version of the applications from www.addin-vendor.example" & vbCrLf & vbCrLf & ex.Message)
                                         FailCount = True
