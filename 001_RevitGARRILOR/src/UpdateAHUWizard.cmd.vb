@@ -32,6 +32,7 @@ Public Class UpdateAHUWizard
 
         If Dir(UpdaterPath) = "" Then
             MsgBox("Error loading.  Please Verify that the addin has been installed correctly.")
+            Execute = Autodesk.Revit.UI.Result.Failed
             Exit Function
         End If
 
@@ -42,7 +43,9 @@ Public Class UpdateAHUWizard
         Dim RevitAddIn As Reflection.Assembly = Reflection.Assembly.LoadFrom(UpdaterPath)
         Dim UpdatingApp As Object = RevitAddIn.CreateInstance(ClassName)
 
-        Result = UpdatingApp.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, UpdatingApp, {revit, message, elements})
+        Dim Args As Object() = {revit, message, elements}
+        Result = UpdatingApp.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, UpdatingApp, Args)
+        message = Args(1)
         Execute = Result
     End Function
 End Class

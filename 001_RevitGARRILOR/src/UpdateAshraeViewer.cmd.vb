@@ -33,7 +33,9 @@ Public Class UpdateAshraeViewer
             Dim RevitAddIn As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(UpdaterPath)
             Dim UpdatingApp As Object = RevitAddIn.CreateInstance(ClassName)
 
-            Result = UpdatingApp.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, UpdatingApp, {revit, message, elements})
+            Dim Args As Object() = {revit, message, elements}
+            Result = UpdatingApp.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, UpdatingApp, Args)
+            message = Args(1)
 
             Execute = Result
 

@@ -30,9 +30,10 @@ Public Class UpdateCADLineWeightFile
         Dim obj = oAssembly.CreateInstance(sClassName)
 
         Dim result As Autodesk.Revit.UI.Result
+        Dim Args As Object() = {revit, message, elements}
         result = obj.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, obj, _
-        New Object() _
-        {revit, message, elements})
+        Args)
+        message = Args(1)
 
         Return result
     End Function

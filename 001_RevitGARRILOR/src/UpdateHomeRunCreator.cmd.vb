@@ -32,7 +32,9 @@ Public Class UpdateHomeRunCreator
         Dim RevitAddIn As Reflection.Assembly = Reflection.Assembly.LoadFrom(UpdaterPath)
         Dim UpdatingApp As Object = RevitAddIn.CreateInstance(ClassName)
 
-        Result = UpdatingApp.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, UpdatingApp, {revit, message, elements})
+        Dim Args As Object() = {revit, message, elements}
+        Result = UpdatingApp.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, UpdatingApp, Args)
+        message = Args(1)
         Execute = Result
     End Function
 End Class
