@@ -94,4 +94,11 @@ Public Module FileRoutines
         File.WriteAllLines(IniFilePath, Lines, System.Text.Encoding.Unicode)
         Return True
     End Function
+
+    'True when the web version is newer than the installed one, comparing part by part (1.10.0 is newer than 1.9.0); text that is no version compares as text
+    Public Function IsNewerVersion(WebVersion As String, CurrentVersion As String) As Boolean
+        Dim Web As System.Version = Nothing, Current As System.Version = Nothing
+        If System.Version.TryParse(WebVersion, Web) And System.Version.TryParse(CurrentVersion, Current) Then Return Web > Current
+        Return WebVersion > CurrentVersion
+    End Function
 End Module

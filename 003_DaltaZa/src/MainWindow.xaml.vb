@@ -159,7 +159,7 @@ Class MainWindow
         WebUpdateIniFile = UpdatePath & "WebUpdates2016.ini"
         Try
             MyFileDownload = New WebFileDownloader
-            bDownload = MyFileDownload.DownloadFile("http://www.updates.example/files/WebUpdates2016.ini", WebUpdateIniFile)
+            bDownload = MyFileDownload.DownloadFile("https://www.updates.example/files/WebUpdates2016.ini", WebUpdateIniFile)
         Catch ex As Exception
             MsgBox("Error retrieving updates: " & ex.Message, MsgBoxStyle.OkOnly, "Unable To Connect To Web Updates")
         End Try
@@ -183,31 +183,31 @@ TryAgain:
         ReDim Preserve FilesToUpdate(0)
         Dim j As Integer = 0
 
-        If WebVersion_ParameterXfmr > CurrentVersion_ParameterXfmr Or PerformForceUpdate Or AltMethod Then
+        If IsNewerVersion(WebVersion_ParameterXfmr, CurrentVersion_ParameterXfmr) Or PerformForceUpdate Or AltMethod Then
             ReDim Preserve FilesToUpdate(j)
             FilesToUpdate(j) = "2016ParameterXfmr.dll"
             j = j + 1
         End If
 
-        If WebVersion_AddIns > CurrentVersion_AddIns Or PerformForceUpdate Or AltMethod Then
+        If IsNewerVersion(WebVersion_AddIns, CurrentVersion_AddIns) Or PerformForceUpdate Or AltMethod Then
             ReDim Preserve FilesToUpdate(j)
             FilesToUpdate(j) = "2016AddIns.dll"
             j = j + 1
         End If
 
-        If WebVersion_Bridge > CurrentVersion_Bridge Or PerformForceUpdate Or AltMethod Then
+        If IsNewerVersion(WebVersion_Bridge, CurrentVersion_Bridge) Or PerformForceUpdate Or AltMethod Then
             ReDim Preserve FilesToUpdate(j)
             FilesToUpdate(j) = "2016Bridge.dll"
             j = j + 1
         End If
 
-        If WebVersion_FormGraph > CurrentVersion_FormGraph Or PerformForceUpdate Or AltMethod Then
+        If IsNewerVersion(WebVersion_FormGraph, CurrentVersion_FormGraph) Or PerformForceUpdate Or AltMethod Then
             ReDim Preserve FilesToUpdate(j)
             FilesToUpdate(j) = "2016FormGraph.dll"
             j = j + 1
         End If
 
-        If WebVersion_Ribbon > CurrentVersion_Ribbon Or PerformForceUpdate Then
+        If IsNewerVersion(WebVersion_Ribbon, CurrentVersion_Ribbon) Or PerformForceUpdate Then
             ReDim Preserve FilesToUpdate(j)
             FilesToUpdate(j) = "2016Ribbon.dll"
             j = j + 1
@@ -244,7 +244,7 @@ TryAgain:
                         FileOpen(number, UpdatePath & "2016ParameterXfmr.dll", OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.LockReadWrite)
                         FileClose(number)
                     Catch ex As Exception
-                        If ex.Message.ToLower.Contains("is denied.") Then
+                        If TypeOf ex Is UnauthorizedAccessException Then
                             AltMethod = True
                             GoTo TryAgain
                         End If
@@ -255,7 +255,7 @@ TryAgain:
                         FileOpen(number, UpdatePath & "2016AddIns.dll", OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.LockReadWrite)
                         FileClose(number)
                     Catch ex As Exception
-                        If ex.Message.ToLower.Contains("is denied.") Then
+                        If TypeOf ex Is UnauthorizedAccessException Then
                             AltMethod = True
                             GoTo TryAgain
                         End If
@@ -266,7 +266,7 @@ TryAgain:
                         FileOpen(number, UpdatePath & "2016Bridge.dll", OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.LockReadWrite)
                         FileClose(number)
                     Catch ex As Exception
-                        If ex.Message.ToLower.Contains("is denied.") Then
+                        If TypeOf ex Is UnauthorizedAccessException Then
                             AltMethod = True
                             GoTo TryAgain
                         End If
@@ -277,7 +277,7 @@ TryAgain:
                         FileOpen(number, UpdatePath & "2016FormGraph.dll", OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.LockReadWrite)
                         FileClose(number)
                     Catch ex As Exception
-                        If ex.Message.ToLower.Contains("is denied.") Then
+                        If TypeOf ex Is UnauthorizedAccessException Then
                             AltMethod = True
                             GoTo TryAgain
                         End If
@@ -293,7 +293,7 @@ TryAgain:
                     LabelMessage = "Downloading file " & iCounter & " of " & FilesToUpdate.Length
                     Me.Dispatcher.BeginInvoke(New UpdateUIDelegate(AddressOf UpdateUI))
 
-                    MyFileDownload.DownloadFileWithProgress("http://www.updates.example/files/" & FileToUpdate, UpdatePath & FileToUpdate)
+                    MyFileDownload.DownloadFileWithProgress("https://www.updates.example/files/" & FileToUpdate, UpdatePath & FileToUpdate)
                     iCounter = iCounter + 1
                 Next
 
@@ -326,7 +326,7 @@ retest:
                             FileOpen(number, StdFilePath, OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.LockReadWrite)
                             FileClose(number)
                         Catch ex As Exception
-                            If ex.Message.ToLower.Contains("is denied.") Then
+                            If TypeOf ex Is UnauthorizedAccessException Then
                                 If Not AltMethod And Not FileToUpdate.Contains("2016Ribbon") Then
                                     AltMethod = True
                                     GoTo TryAgain
@@ -418,6 +418,7 @@ doneupdatingthisone:
 
             Catch ex As Exception
                 If Not QuietInstall Then MsgBox("Error: " & ex.Message)
+                FailCount = True
             End Try
             If FailCount Then
                 LabelMessage = "Update Completed With Errors"

@@ -25,7 +25,8 @@ Public Class WebFileDownloader
         End Try
     End Function
 
-    'Downloads the file in blocks, reporting its size and the amount downloaded, until done or StopDownload is called
+    'Downloads the file in blocks, reporting its size and the amount downloaded, until done or StopDownload is called;
+    'a failure is reported and thrown on, so that the caller installs nothing more
     Public Sub DownloadFileWithProgress(ByVal URL As String, ByVal Location As String)
         StopRequested = False
         Try
@@ -48,6 +49,7 @@ Public Class WebFileDownloader
             End If
         Catch ex As Exception
             RaiseEvent FileDownloadFailed(ex)
+            Throw
         End Try
     End Sub
 

@@ -215,7 +215,7 @@ namespace Revit.GARRILOR
 
 
                 FilesToUpdateIndex = 0;
-                if (LatestParameterXfmrVersion.CompareTo(CurrentParameterXfmrVersion) > 0)
+                if (FileRoutines.IsNewerVersion(LatestParameterXfmrVersion, CurrentParameterXfmrVersion))
                 {
                     //found a new version; add it to the list
                     System.Array.Resize(ref FilesToUpdateArray, FilesToUpdateIndex + 1);
@@ -223,7 +223,7 @@ namespace Revit.GARRILOR
                     FilesToUpdateIndex = FilesToUpdateIndex + 1;
                 }
 
-                if (LatestAddinsVersion.CompareTo(CurrentAddinsVersion) > 0)
+                if (FileRoutines.IsNewerVersion(LatestAddinsVersion, CurrentAddinsVersion))
                 {
                     //found a new version; add it to the list
                     System.Array.Resize(ref FilesToUpdateArray, FilesToUpdateIndex + 1);
@@ -232,7 +232,7 @@ namespace Revit.GARRILOR
                 }
 
 
-                if (LatestLibraryBridgeVersion.CompareTo(CurrentLibraryBridgeVersion) > 0)
+                if (FileRoutines.IsNewerVersion(LatestLibraryBridgeVersion, CurrentLibraryBridgeVersion))
                 {
                     //found a new version; add it to the list
                     System.Array.Resize(ref FilesToUpdateArray, FilesToUpdateIndex + 1);
@@ -240,7 +240,7 @@ namespace Revit.GARRILOR
                     FilesToUpdateIndex = FilesToUpdateIndex + 1;
                 }
 
-                if (LatestLibraryFormGVersion.CompareTo(CurrentLibraryFormGVersion) > 0)
+                if (FileRoutines.IsNewerVersion(LatestLibraryFormGVersion, CurrentLibraryFormGVersion))
                 {
                     //found a new version; add it to the list
                     System.Array.Resize(ref FilesToUpdateArray, FilesToUpdateIndex + 1);
@@ -250,7 +250,7 @@ namespace Revit.GARRILOR
 
 
                 bool IsUpdateToRibbon = false;
-                if (LatestRibbonVersion.CompareTo(CurrentRibbonVersion) > 0)
+                if (FileRoutines.IsNewerVersion(LatestRibbonVersion, CurrentRibbonVersion))
                 {
                     //found a new version; add it to the list
                     System.Array.Resize(ref FilesToUpdateArray, FilesToUpdateIndex + 1);

@@ -81,6 +81,14 @@ Public Class WebFileDownloaderTests
     End Sub
 
     <Fact>
+    Sub DownloadFileWithProgressReportsAndThrowsOn404SoTheUpdaterInstallsNothing()
+        Dim Failure As Exception = Nothing
+        AddHandler Downloader.FileDownloadFailed, Sub(ex) Failure = ex
+        Assert.Throws(Of WebException)(Sub() Downloader.DownloadFileWithProgress(Url & "missing", Target))
+        Assert.Contains("404", Failure.Message)
+    End Sub
+
+    <Fact>
     Sub DownloadFileReturnsTrueWithTheFileAndFalseWithFileDownloadFailedOn404()
         Dim Failure As Exception = Nothing
         AddHandler Downloader.FileDownloadFailed, Sub(ex) Failure = ex

@@ -60,6 +60,8 @@ public class RibbonTests
     {
         WriteInstalledVersions("2.0.0.00");
         Assert.Null(Shutdown());
+        WriteInstalledVersions("10.0.0.00"); // newer than the built-in 2.0.0.00, part by part
+        Assert.Null(Shutdown());
     }
 
     [Fact]
