@@ -345,8 +345,9 @@ namespace Revit.GARRILOR
 
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                MessageBox.Show("Unable to start the updater: " + ex.Message, "RF Tools Update");
             }
         }
 
@@ -1159,12 +1160,18 @@ namespace Revit.GARRILOR
         /// <remarks></remarks>
         private BitmapSource LoadBitmap(Bitmap source)
         {
-            return System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(
-                  source.GetHbitmap(),
+            IntPtr hBitmap = source.GetHbitmap();
+            BitmapSource bitmap = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(
+                  hBitmap,
                   IntPtr.Zero,
                   System.Windows.Int32Rect.Empty,
                   BitmapSizeOptions.FromEmptyOptions());
+            DeleteObject(hBitmap);
+            return bitmap;
         }
+
+        [System.Runtime.InteropServices.DllImport("gdi32.dll")]
+        private static extern bool DeleteObject(IntPtr hObject);
 
         /// <summary>
         /// Checks for RF Tools Ribbon updates
@@ -1345,7 +1352,7 @@ namespace Revit.GARRILOR
                 tmpCopyIniLoc = "C:\\Revit\\Common\\FilePaths.ini";
                 if (File.Exists(tmpCopyIniLoc))
                 {
-                    File.WriteAllText(updateIniLocationTest, Ribbon.Properties.Resources.RFTools);
+                    File.WriteAllText(@"C:\Revit\Common\RFTools.ini", Ribbon.Properties.Resources.RFTools);
 
 
                 }
