@@ -74,7 +74,7 @@ namespace Autodesk.Revit.DB
             Category category = Settings.Categories.get_Item(name);
             if (category == null)
             {
-                int id = Enum.TryParse("OST_" + name.Replace(" ", ""), out BuiltInCategory builtIn) ? (int)builtIn : -3000000 - Settings.Categories.Size;
+                int id = Enum.TryParse("OST_" + name.Replace(" ", "").Replace("-", ""), out BuiltInCategory builtIn) ? (int)builtIn : -3000000 - Settings.Categories.Size;
                 category = new Category(name, new ElementId(id));
                 Settings.Categories.Add(category);
             }
@@ -117,7 +117,7 @@ namespace Autodesk.Revit.DB
     public class Categories : CategoryNameMap { }
 
     /// <summary>The built-in categories the suite names (the values are the stand-in's own). A model file's
-    /// category takes the built-in id when its name, without spaces, is the member's name after OST_.</summary>
+    /// category takes the built-in id when its name, without spaces and hyphens, is the member's name after OST_.</summary>
     public enum BuiltInCategory
     {
         OST_Views = -2000279,
@@ -125,6 +125,7 @@ namespace Autodesk.Revit.DB
         OST_LightingFixtureTags = -2005010,
         OST_ElectricalFixtures = -2001060,
         OST_ElectricalFixtureTags = -2005011,
+        OST_MultiCategoryTags = -2008105,
     }
 
     public class Category
@@ -202,12 +203,15 @@ namespace Autodesk.Revit.Creation
         readonly DB.Document document;
         internal Document(DB.Document document) { this.document = document; }
 
-        /// <summary>Tags the element by its category in the view, with the head at the point: the tag takes the first
-        /// loaded type of the element category's tag category, and there must be one.</summary>
+        /// <summary>Tags the element by its category (or, with TM_ADDBY_MULTICATEGORY, by the Multi-Category Tags
+        /// category) in the view, with the head at the point: the tag takes the first loaded type of that tag
+        /// category, and there must be one.</summary>
         public IndependentTag NewTag(View dbView, Element elemToTag, bool addLeader, TagMode tagMode, TagOrientation tagOrientation, XYZ pnt)
         {
             document.CheckModifiable();
-            Category tagCategory = elemToTag.Category?.TagCategory;
+            Category tagCategory = tagMode == TagMode.TM_ADDBY_MULTICATEGORY
+                ? document.Settings.Categories.Cast<Category>().FirstOrDefault(c => c.Id == new ElementId(BuiltInCategory.OST_MultiCategoryTags))
+                : elemToTag.Category?.TagCategory;
             FamilySymbol type = document.AllElements.OfType<FamilySymbol>().FirstOrDefault(t => tagCategory != null && t.Category == tagCategory);
             if (type == null) throw new InvalidOperationException("There is no loaded tag type for the category of element " + elemToTag.Id + ".");
             var tag = new IndependentTag
