@@ -308,9 +308,10 @@ Partial Public Class ElementTagger
                         Dim CountOfTransactionAction As String = "0"
                         Try
                             Dim tempel As Element = MyDoc.GetElement(TagID)
-                            ' The tag is created by category and without a leader. The chosen type
-                            ' and leader settings are applied in the next steps.
-                            Dim newTag As IndependentTag = MyUIDoc.Document.Create.NewTag(TempElView.View, TempElView.Elem, False, TagMode.TM_ADDBY_CATEGORY, theOrient, TagPoint)
+                            ' The tag is created by category (by multi-category for a multi-category
+                            ' type) and without a leader. The chosen type and leader settings are
+                            ' applied in the next steps.
+                            Dim newTag As IndependentTag = MyUIDoc.Document.Create.NewTag(TempElView.View, TempElView.Elem, False, If(tempel.Category.Id.IntegerValue = BuiltInCategory.OST_MultiCategoryTags, TagMode.TM_ADDBY_MULTICATEGORY, TagMode.TM_ADDBY_CATEGORY), theOrient, TagPoint)
                             CountOfTransactionAction = "1"
 
                             ' If the chosen type cannot be used for this tag, the new tag is

@@ -63,6 +63,10 @@ Partial Public Class ElementTagger
 
                     ElseIf (CurrentBuiltInCategoryName = "HVAC Zones") And (CurrentTagBuiltInCategoryName = "Zone Tags") Then
 
+                    ElseIf CurrentTagBuiltInCategoryName = "Multi-Category Tags" Then
+                        ' A multi-category tag type tags elements of any category, so it shares no stem
+                        ' with them and passes here.
+
                     ElseIf ((CurrentBuiltInCategoryName.Length > 1) And (CurrentTagBuiltInCategoryName.Length > 1)) Then
                         ' Drops the last character of the element category name to turn the plural
                         ' into a stem, e.g. "Doors" gives "Door", found in "Door Tags", so the

@@ -113,6 +113,13 @@ select 1 2 3
         Assert.Equal({"1 (12, 1)", "2 (2, 10)"}, Tags(Doc))
     End Sub
 
+    'A multi-category tag type tags elements of any category.
+    <Theory>
+    <InlineData("tagtype Multi-Category Tags | Multi-Category Tag | Standard", "3=Multi-Category Tags|4=[Multi-Category Tag]Standard", "3 (2, 1)")>
+    Sub TagTypesAndAnchors(ExtraModel As String, Changes As String, Expected As String)
+        Assert.Contains(Expected, Tags(Run(ExtraModel, {Preset(Changes.Split("|"c))}, AddressOf ApplyPreset)))
+    End Sub
+
     <Fact>
     Sub APresetsFileIsCreatedFromTheResourceWhenMissing()
         Dim Presets As String() = Nothing
