@@ -47,6 +47,20 @@ namespace Autodesk.Revit.DB
 
         public XYZ OfVector(XYZ v) => BasisX * v.X + BasisY * v.Y + BasisZ * v.Z;
         public XYZ OfPoint(XYZ p) => OfVector(p) + Origin;
+
+        /// <summary>The transform that undoes this one: the inverse matrix (the basis vectors' cross products, as
+        /// rows, over the determinant) and the origin taken back through it.</summary>
+        public Transform Inverse
+        {
+            get
+            {
+                XYZ r0 = BasisY.CrossProduct(BasisZ), r1 = BasisZ.CrossProduct(BasisX), r2 = BasisX.CrossProduct(BasisY);
+                double f = 1 / (BasisX.X * r0.X + BasisX.Y * r0.Y + BasisX.Z * r0.Z);
+                var t = new Transform { BasisX = new XYZ(r0.X, r1.X, r2.X) * f, BasisY = new XYZ(r0.Y, r1.Y, r2.Y) * f, BasisZ = new XYZ(r0.Z, r1.Z, r2.Z) * f };
+                t.Origin = t.OfVector(Origin) * -1;
+                return t;
+            }
+        }
     }
 
     public abstract class Curve
@@ -78,10 +92,12 @@ namespace Autodesk.Revit.DB
         public bool ComputeReferences { get; set; }
     }
 
+    /// <summary>A box from Min to Max in its own frame; Transform takes that frame to the model (identity by default).</summary>
     public class BoundingBoxXYZ
     {
         public XYZ Min { get; set; }
         public XYZ Max { get; set; }
+        public Transform Transform { get; set; } = new Transform();
     }
 
     /// <summary>An element's geometry: here the eight corners of its solid box.</summary>
