@@ -139,6 +139,9 @@ Partial Public Class ElementTagger
                 If Not tBBXform Is Nothing Then
                     Dim TransformGeom As GeometryElement = elemGeom.GetTransformed(tBBXform)
                     BB2 = TransformGeom.GetBoundingBox()
+                    ' The box lies in the turned frame; its Transform turns its points back into
+                    ' the model.
+                    BB2.Transform = tBBXform.Inverse
                 Else
                     BB2 = elemGeom.GetBoundingBox()
                 End If
@@ -163,17 +166,18 @@ Partial Public Class ElementTagger
         Dim RightPt As XYZ = New XYZ
 
         If Not BB2 Is Nothing Then
-            ' The nine anchors all have Z = 0, so the tag point lies in the plan plane. When BB2
-            ' is Nothing they all stay at the origin.
-            TLC = New XYZ(BB2.Min.X, BB2.Max.Y, 0)
-            TC = New XYZ((BB2.Min.X + BB2.Max.X) / 2, BB2.Max.Y, 0)
-            TRC = New XYZ(BB2.Max.X, BB2.Max.Y, 0)
-            MidLC = New XYZ(BB2.Min.X, (BB2.Min.Y + BB2.Max.Y) / 2, 0)
-            MidC = New XYZ((BB2.Min.X + BB2.Max.X) / 2, (BB2.Min.Y + BB2.Max.Y) / 2, 0)
-            MidRC = New XYZ(BB2.Max.X, (BB2.Min.Y + BB2.Max.Y) / 2, 0)
-            BLC = New XYZ(BB2.Min.X, BB2.Min.Y, 0)
-            BC = New XYZ((BB2.Min.X + BB2.Max.X) / 2, BB2.Min.Y, 0)
-            BRC = New XYZ(BB2.Max.X, BB2.Min.Y, 0)
+            ' The nine anchors all have Z = 0, so the tag point lies in the plan plane, and are
+            ' taken into the model through the box's Transform. When BB2 is Nothing they all stay
+            ' at the origin.
+            TLC = BB2.Transform.OfPoint(New XYZ(BB2.Min.X, BB2.Max.Y, 0))
+            TC = BB2.Transform.OfPoint(New XYZ((BB2.Min.X + BB2.Max.X) / 2, BB2.Max.Y, 0))
+            TRC = BB2.Transform.OfPoint(New XYZ(BB2.Max.X, BB2.Max.Y, 0))
+            MidLC = BB2.Transform.OfPoint(New XYZ(BB2.Min.X, (BB2.Min.Y + BB2.Max.Y) / 2, 0))
+            MidC = BB2.Transform.OfPoint(New XYZ((BB2.Min.X + BB2.Max.X) / 2, (BB2.Min.Y + BB2.Max.Y) / 2, 0))
+            MidRC = BB2.Transform.OfPoint(New XYZ(BB2.Max.X, (BB2.Min.Y + BB2.Max.Y) / 2, 0))
+            BLC = BB2.Transform.OfPoint(New XYZ(BB2.Min.X, BB2.Min.Y, 0))
+            BC = BB2.Transform.OfPoint(New XYZ((BB2.Min.X + BB2.Max.X) / 2, BB2.Min.Y, 0))
+            BRC = BB2.Transform.OfPoint(New XYZ(BB2.Max.X, BB2.Min.Y, 0))
         End If
 
         Dim tBB As BoundingBoxXYZ

@@ -113,9 +113,11 @@ select 1 2 3
         Assert.Equal({"1 (12, 1)", "2 (2, 10)"}, Tags(Doc))
     End Sub
 
-    'A multi-category tag type tags elements of any category.
+    'A multi-category tag type tags elements of any category; a bounding-box anchor of a turned fixture (at 0, -20 ft,
+    '2 x 4 ft, turned 90 degrees) is its own top left corner, in the model.
     <Theory>
     <InlineData("tagtype Multi-Category Tags | Multi-Category Tag | Standard", "3=Multi-Category Tags|4=[Multi-Category Tag]Standard", "3 (2, 1)")>
+    <InlineData("element 4 | Lighting Fixtures | Troffer | point 0 -6096 0 | rotation 90 | size 609.6 1219.2 0" & vbLf & "select 4", "8=Bounding Box: Top Left|10=0|14=0", "4 (-2, -21)")>
     Sub TagTypesAndAnchors(ExtraModel As String, Changes As String, Expected As String)
         Assert.Contains(Expected, Tags(Run(ExtraModel, {Preset(Changes.Split("|"c))}, AddressOf ApplyPreset)))
     End Sub
