@@ -23,8 +23,10 @@ Partial Public Class ElementTagger
         Next
 
         ' The dialog is modal, so the code below runs only after it closes. SelectedCancel,
-        ' SelectedPresetName and SelectedTagDescription are read from it afterwards.
+        ' SelectedPresetName and SelectedTagDescription are plain fields, read from it afterwards
+        ' even though it is disposed at once.
         Call DescriptionDialog.ShowDialog()
+        DescriptionDialog.Dispose()
 
         ' Exit sub if they clicked cancel.
         If DescriptionDialog.SelectedCancel Then Exit Sub
