@@ -463,12 +463,12 @@ Partial Public Class ElementTagger
         'Find and run the existing Elec Fixture Tag tool.
         Me.Close()
         ' The circuit tag dialog is shown modally after this form closes. Any exception it raises
-        ' is discarded.
+        ' is shown to the user.
         Dim CircuitTagger As New CircuitTagPlacer(Me.revit)
         Try
             Call CircuitTagger.ShowDialog()
         Catch ex As Exception
-
+            MsgBox(ex.Message, , "Electrical Fixture Tagger")
         End Try
 
     End Sub
