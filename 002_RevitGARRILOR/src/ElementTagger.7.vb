@@ -23,8 +23,10 @@ Partial Public Class ElementTagger
         Next
 
         ' The dialog is modal, so the code below runs only after it closes. SelectedCancel,
-        ' SelectedPresetName and SelectedTagDescription are read from it afterwards.
+        ' SelectedPresetName and SelectedTagDescription are plain fields, read from it afterwards
+        ' even though it is disposed at once.
         Call DescriptionDialog.ShowDialog()
+        DescriptionDialog.Dispose()
 
         ' Exit sub if they clicked cancel.
         If DescriptionDialog.SelectedCancel Then Exit Sub
@@ -461,12 +463,12 @@ Partial Public Class ElementTagger
         'Find and run the existing Elec Fixture Tag tool.
         Me.Close()
         ' The circuit tag dialog is shown modally after this form closes. Any exception it raises
-        ' is discarded.
+        ' is shown to the user.
         Dim CircuitTagger As New CircuitTagPlacer(Me.revit)
         Try
             Call CircuitTagger.ShowDialog()
         Catch ex As Exception
-
+            MsgBox(ex.Message, , "Electrical Fixture Tagger")
         End Try
 
     End Sub
