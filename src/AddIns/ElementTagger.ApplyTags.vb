@@ -418,7 +418,7 @@ Partial Public Class ElementTagger
             Catch ex As Exception
                 ' A failure on one element is reported in a message box, and the search continues
                 ' with the next element.
-                MsgBox("Error 2f:  " & ex.Message.ToString)
+                MsgBox("Error 2f:  " & ex.Message)
             End Try
         Next
         ' Reached only when no family symbol of the category matches the stored name.

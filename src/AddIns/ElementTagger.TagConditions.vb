@@ -36,13 +36,13 @@ Partial Public Class ElementTagger
             ElseIf ThisTag.Category Is Nothing Then
                 Return False
             Else
-                CurrentTagBuiltInCategoryName = ThisTag.Category.Name.ToString
+                CurrentTagBuiltInCategoryName = ThisTag.Category.Name
             End If
 
             If CurrentElementViewPair.Elem.Category Is Nothing Then
                 Return False
             Else
-                Dim CurrentBuiltInCategoryName As String = CurrentElementViewPair.Elem.Category.Name.ToString
+                Dim CurrentBuiltInCategoryName As String = CurrentElementViewPair.Elem.Category.Name
 
                 ' The category match only runs in a US English session because it compares display
                 ' names; in any other language every category pairing passes.
@@ -139,10 +139,10 @@ Partial Public Class ElementTagger
                 End If
                 Return True
             Else
-                ' CStr keeps Nothing as Nothing, so the next line turns a missing value into an
-                ' empty string, which the numeric branches then read as zero.
-                CurrentParamValue1 = CStr(GTools.GetParameterOrPropertyValue(CurrentElementViewPair.Elem, CurrentTagCreationProperty.Param1,
-                                                                             MyDoc, "Either", MyDoc))
+                ' A missing value comes back as Nothing, so the next line turns it into an empty
+                ' string, which the numeric branches then read as zero.
+                CurrentParamValue1 = GTools.GetParameterOrPropertyValue(CurrentElementViewPair.Elem, CurrentTagCreationProperty.Param1,
+                                                                        MyDoc, "Either", MyDoc)
                 If CurrentParamValue1 Is Nothing Then CurrentParamValue1 = ""
             End If
 
@@ -281,8 +281,8 @@ Partial Public Class ElementTagger
 
             ' Reached in AND mode after Param1 passed, or in OR mode after Param1 failed; either
             ' way Param2 alone now decides the result.
-            CurrentParamValue2 = CStr(GTools.GetParameterOrPropertyValue(CurrentElementViewPair.Elem, CurrentTagCreationProperty.Param2,
-                                                                         MyDoc, "Either", MyDoc))
+            CurrentParamValue2 = GTools.GetParameterOrPropertyValue(CurrentElementViewPair.Elem, CurrentTagCreationProperty.Param2,
+                                                                    MyDoc, "Either", MyDoc)
             If CurrentParamValue2 Is Nothing Then CurrentParamValue2 = ""
 
             If Not CurrentParamValue2 Is Nothing Then
