@@ -258,7 +258,7 @@ Partial Public Class ElementTagger
 
 
         Dim CurrGeneralTools As GeneralTools = New GeneralTools
-        Dim OffsetVector As XYZ = New XYZ
+        Dim OffsetPoint As XYZ = New XYZ
         ' Empty offset and factor strings become "0" and "1" before the implicit string-to-Double
         ' conversion; non-numeric text throws and is caught below, setting ParamX to 0.
         If CurrentTagCreationProperty.OffsetX = "" Then CurrentTagCreationProperty.OffsetX = "0"
@@ -404,9 +404,8 @@ Partial Public Class ElementTagger
                 ParamY = -ParamY
             End If
         End If
-        ' Despite its name, this holds the absolute tag point: the anchor plus the offsets, with Z
-        ' = 0.
-        OffsetVector = New XYZ((Pt.X + ParamX), (Pt.Y + ParamY), 0)
+        ' The tag point: the anchor plus the offsets, with Z = 0.
+        OffsetPoint = New XYZ((Pt.X + ParamX), (Pt.Y + ParamY), 0)
 
         If CurrentTagCreationProperty.RelativeToRotation Then
             Dim extraRotation As Double = 0
@@ -431,18 +430,16 @@ Partial Public Class ElementTagger
             ' Turning about the anchor by the element's rotation makes the offsets follow the
             ' element's axes rather than the view's.
             Dim CurTransform = Transform.CreateRotationAtPoint(XYZ.BasisZ, BoundingBoxRotation, Pt)
-            Dim NewPoint As XYZ = CurTransform.OfPoint(OffsetVector)
-            OffsetVector = NewPoint
+            OffsetPoint = CurTransform.OfPoint(OffsetPoint)
             If Not extraRotation = 0 Then
                 ' The half turn pivots on the centre of the view bounding box (the origin if there
                 ' was none), moving the point to the opposite side of the element.
                 CurTransform = Transform.CreateRotationAtPoint(XYZ.BasisZ, extraRotation, MiddlePt)
-                NewPoint = CurTransform.OfPoint(OffsetVector)
-                OffsetVector = NewPoint
+                OffsetPoint = CurTransform.OfPoint(OffsetPoint)
             End If
         End If
 
-        GetPointForTagInsertion = OffsetVector
+        GetPointForTagInsertion = OffsetPoint
 
     End Function
 
