@@ -504,25 +504,25 @@ Partial Public Class ElementTagger
     End Sub
 
     ''' <summary>
-    ''' Turns a length in the chosen units into feet, even though the parameter is named FeetInput.
+    ''' Turns a length in the chosen units into feet.
     ''' Examples: 304.8 mm gives 1 ft, 1 m gives about 3.2808 ft, and 6 inches gives 0.5 ft. Unknown
     ''' unit text is treated as feet.
     ''' </summary>
-    Private Function ConvertSelectedUnitsToFeet(ByVal SelectedUnits As String, ByVal FeetInput As Double) As Double
+    Private Function ConvertSelectedUnitsToFeet(ByVal SelectedUnits As String, ByVal LengthInput As Double) As Double
         If SelectedUnits = "mm" Then
-            ConvertSelectedUnitsToFeet = FeetInput / (12 * 25.4)
+            ConvertSelectedUnitsToFeet = LengthInput / (12 * 25.4)
         ElseIf SelectedUnits = "cm" Then
-            ConvertSelectedUnitsToFeet = FeetInput / (12 * 2.54)
+            ConvertSelectedUnitsToFeet = LengthInput / (12 * 2.54)
         ElseIf SelectedUnits = "dm" Then
-            ConvertSelectedUnitsToFeet = FeetInput / (12 * 0.254)
+            ConvertSelectedUnitsToFeet = LengthInput / (12 * 0.254)
         ElseIf SelectedUnits = "m" Then
-            ConvertSelectedUnitsToFeet = FeetInput / (12 * 0.0254)
+            ConvertSelectedUnitsToFeet = LengthInput / (12 * 0.0254)
         ElseIf SelectedUnits = "ft" Then
-            ConvertSelectedUnitsToFeet = FeetInput
+            ConvertSelectedUnitsToFeet = LengthInput
         ElseIf SelectedUnits = "inches" Then
-            ConvertSelectedUnitsToFeet = FeetInput / (12)
+            ConvertSelectedUnitsToFeet = LengthInput / (12)
         Else
-            ConvertSelectedUnitsToFeet = FeetInput
+            ConvertSelectedUnitsToFeet = LengthInput
         End If
 
     End Function
