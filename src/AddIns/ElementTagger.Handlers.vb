@@ -385,30 +385,30 @@ Partial Public Class ElementTagger
         ' An empty name, or the current name, leaves everything unchanged.
         If (NewName = "") Or (NewName = ListBoxPresets.SelectedItem.ToString) Then Return
 
-        Dim ListToRename As New List(Of TagCreationProperty)
+        Dim ListToRemove As New List(Of TagCreationProperty)
         ' Records already stored under the new name are queued for removal. Renaming onto an
         ' existing preset name therefore replaces that preset's records with the renamed ones
         ' instead of merging the two sets.
         For Each TCP As TagCreationProperty In AllTagCreationProperties
             If TCP.PresetName = NewName Then
-                ListToRename.Add(TCP)
+                ListToRemove.Add(TCP)
             End If
         Next
         Dim TagsToBeRenamed As New List(Of TagCreationProperty)
         If ListBoxPresets.SelectedItem IsNot Nothing Then
-            ' TagCreationProperty is a structure, so TCP is a copy. ListToRename receives it with
+            ' TagCreationProperty is a structure, so TCP is a copy. ListToRemove receives it with
             ' the old name, which later removes the original records by their old key. The copy is
             ' then renamed and kept in TagsToBeRenamed for re-adding.
             For Each TCP As TagCreationProperty In AllTagCreationProperties
                 If TCP.PresetName = ListBoxPresets.SelectedItem.ToString Then
-                    ListToRename.Add(TCP)
+                    ListToRemove.Add(TCP)
                     TCP.PresetName = NewName
                     TagsToBeRenamed.Add(TCP)
                 End If
             Next
         End If
 
-        For Each tag As TagCreationProperty In ListToRename
+        For Each tag As TagCreationProperty In ListToRemove
             Call AllTagCreationProperties.Remove(tag)
         Next
         ' Removal runs first and the renamed copies are added afterwards. Removing after adding
