@@ -186,8 +186,7 @@ Partial Public Class ElementTagger
         tBB = CurrentElementViewPair.Elem.BoundingBox(CurrentElementViewPair.View)
 
         If Not tBB Is Nothing Then
-            Dim Center As XYZ = New XYZ((tBB.Max.X + tBB.Min.X) / 2, (tBB.Max.Y + tBB.Min.Y) / 2, 0)
-            MiddlePt = Center
+            MiddlePt = New XYZ((tBB.Max.X + tBB.Min.X) / 2, (tBB.Max.Y + tBB.Min.Y) / 2, 0)
         End If
 
         ' Each bounding-box mode sets the anchor Pt and two side points. LeftPt and RightPt
@@ -537,9 +536,8 @@ Partial Public Class ElementTagger
         ' folder.
         My.Computer.FileSystem.CreateDirectory(RFToolsFilesPath)
 
-        Dim initialDirectory As String = RFToolsFilesPath
         Dim open As OpenFileDialog = New OpenFileDialog()
-        open.InitialDirectory = initialDirectory
+        open.InitialDirectory = RFToolsFilesPath
         open.AddExtension = True
         open.Title = "Open or Create"
         ' CheckFileExists is False, so the user may type a new name; the file is then created
