@@ -156,10 +156,10 @@ Partial Public Class ElementTagger
         SetListBoxesFromPresets("<None>")
         RefreshTagListFromSelectedPreset()
 
-        Dim intSelectedIDs As List(Of ElementId) = MyUIDoc.Selection.GetElementIds
+        Dim SelectedIDs As List(Of ElementId) = MyUIDoc.Selection.GetElementIds
         ' The count reflects the selection at the moment the form loads, so three selected
         ' elements give "3 Elements in Selection".
-        Me.LabelNumElementsSelected.Text = intSelectedIDs.Count & " Elements in Selection"
+        Me.LabelNumElementsSelected.Text = SelectedIDs.Count & " Elements in Selection"
 
         ' Set last, so the flag is true only once the categories, presets and count are all in
         ' place.
