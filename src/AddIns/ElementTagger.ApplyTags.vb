@@ -26,10 +26,10 @@ Partial Public Class ElementTagger
             Dim ElementsInActiveView As ICollection(Of Element) = FilteredCollect.WhereElementIsNotElementType().ToElements()
             Dim TempView As View = MyUIDoc.Document.ActiveView
             For Each el As Element In ElementsInActiveView
-                Dim Temp1 As New ElementViewPair
-                Temp1.Elem = el
-                Temp1.View = TempView
-                AllElements.Add(Temp1)
+                Dim NewPair As New ElementViewPair
+                NewPair.Elem = el
+                NewPair.View = TempView
+                AllElements.Add(NewPair)
             Next
 
         ElseIf RadioButtonSelectMultipleViews.Checked = True And Me.RadioButtonAllElements.Checked = True Then
@@ -82,10 +82,10 @@ Partial Public Class ElementTagger
                     Dim ElementsInActiveView As ICollection(Of Element) = FilteredCollect.WhereElementIsNotElementType().ToElements()
                     Dim TempView As View = CurView
                     For Each el As Element In ElementsInActiveView
-                        Dim Temp1 As New ElementViewPair
-                        Temp1.Elem = el
-                        Temp1.View = TempView
-                        AllElements.Add(Temp1)
+                        Dim NewPair As New ElementViewPair
+                        NewPair.Elem = el
+                        NewPair.View = TempView
+                        AllElements.Add(NewPair)
                     Next
                 End If
             Next
@@ -142,10 +142,10 @@ Partial Public Class ElementTagger
                             Dim el As Element = MyDoc.GetElement(elID)
                             ' Ids that no longer resolve to an element are skipped.
                             If Not el Is Nothing Then
-                                Dim Temp1 As New ElementViewPair
-                                Temp1.Elem = el
-                                Temp1.View = TempView
-                                AllElements.Add(Temp1)
+                                Dim NewPair As New ElementViewPair
+                                NewPair.Elem = el
+                                NewPair.View = TempView
+                                AllElements.Add(NewPair)
                             End If
                         Next
                     End If
@@ -159,10 +159,10 @@ Partial Public Class ElementTagger
                 For Each elID As ElementId In MyUIDoc.Selection.GetElementIds()
                     Dim el As Element = MyDoc.GetElement(elID)
                     If Not el Is Nothing Then
-                        Dim Temp1 As New ElementViewPair
-                        Temp1.Elem = el
-                        Temp1.View = TempView
-                        AllElements.Add(Temp1)
+                        Dim NewPair As New ElementViewPair
+                        NewPair.Elem = el
+                        NewPair.View = TempView
+                        AllElements.Add(NewPair)
                     End If
                 Next
             End If
