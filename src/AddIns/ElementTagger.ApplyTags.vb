@@ -39,9 +39,9 @@ Partial Public Class ElementTagger
             ' turn the chosen names back into View objects.
             Dim NewCollect As New FilteredElementCollector(MyDoc)
             Dim CatFilter As New Autodesk.Revit.DB.ElementCategoryFilter(BuiltInCategory.OST_Views)
-            Dim myELements2 As ICollection(Of Element) = NewCollect.WherePasses(CatFilter).ToElements()
+            Dim ViewElements As ICollection(Of Element) = NewCollect.WherePasses(CatFilter).ToElements()
 
-            For Each el As Element In myELements2
+            For Each el As Element In ViewElements
                 If TypeOf el Is Autodesk.Revit.DB.View Then
                     Dim TempEl As Autodesk.Revit.DB.View = TryCast(el, Autodesk.Revit.DB.View)
                     ' View templates are left out, so only real views are offered in the picker.
@@ -64,7 +64,7 @@ Partial Public Class ElementTagger
                 Dim CurView As Autodesk.Revit.DB.View = Nothing
                 ' Views are matched by name and the loop stops at the first hit. If two views
                 ' share a name, only the first one in collector order is tagged.
-                For Each el As Element In myELements2
+                For Each el As Element In ViewElements
                     If TypeOf el Is Autodesk.Revit.DB.View Then
                         Dim TempEl As Autodesk.Revit.DB.View = TryCast(el, Autodesk.Revit.DB.View)
                         If TempEl.IsTemplate = False Then
@@ -102,9 +102,9 @@ Partial Public Class ElementTagger
                 Dim ViewList As New List(Of String)
                 Dim NewCollect As New FilteredElementCollector(MyDoc)
                 Dim CatFilter As New Autodesk.Revit.DB.ElementCategoryFilter(BuiltInCategory.OST_Views)
-                Dim myELements2 As ICollection(Of Element) = NewCollect.WherePasses(CatFilter).ToElements()
+                Dim ViewElements As ICollection(Of Element) = NewCollect.WherePasses(CatFilter).ToElements()
 
-                For Each el As Element In myELements2
+                For Each el As Element In ViewElements
                     If TypeOf el Is Autodesk.Revit.DB.View Then
                         Dim TempEl As Autodesk.Revit.DB.View = TryCast(el, Autodesk.Revit.DB.View)
                         If TempEl.IsTemplate = False Then
@@ -122,7 +122,7 @@ Partial Public Class ElementTagger
                 'Select Views
                 For Each TempString As String In FinalListOftemplates
                     Dim CurView As Autodesk.Revit.DB.View = Nothing
-                    For Each el As Element In myELements2
+                    For Each el As Element In ViewElements
                         If TypeOf el Is Autodesk.Revit.DB.View Then
                             Dim TempEl As Autodesk.Revit.DB.View = TryCast(el, Autodesk.Revit.DB.View)
                             If TempEl.IsTemplate = False Then
