@@ -26,10 +26,10 @@ Partial Public Class ElementTagger
             Dim ElementsInActiveView As ICollection(Of Element) = FilteredCollect.WhereElementIsNotElementType().ToElements()
             Dim TempView As View = MyUIDoc.Document.ActiveView
             For Each el As Element In ElementsInActiveView
-                Dim Temp1 As New ElementViewPair
-                Temp1.Elem = el
-                Temp1.View = TempView
-                AllElements.Add(Temp1)
+                Dim NewPair As New ElementViewPair
+                NewPair.Elem = el
+                NewPair.View = TempView
+                AllElements.Add(NewPair)
             Next
 
         ElseIf RadioButtonSelectMultipleViews.Checked = True And Me.RadioButtonAllElements.Checked = True Then
@@ -39,9 +39,9 @@ Partial Public Class ElementTagger
             ' turn the chosen names back into View objects.
             Dim NewCollect As New FilteredElementCollector(MyDoc)
             Dim CatFilter As New Autodesk.Revit.DB.ElementCategoryFilter(BuiltInCategory.OST_Views)
-            Dim myELements2 As ICollection(Of Element) = NewCollect.WherePasses(CatFilter).ToElements()
+            Dim ViewElements As ICollection(Of Element) = NewCollect.WherePasses(CatFilter).ToElements()
 
-            For Each el As Element In myELements2
+            For Each el As Element In ViewElements
                 If TypeOf el Is Autodesk.Revit.DB.View Then
                     Dim TempEl As Autodesk.Revit.DB.View = TryCast(el, Autodesk.Revit.DB.View)
                     ' View templates are left out, so only real views are offered in the picker.
@@ -64,7 +64,7 @@ Partial Public Class ElementTagger
                 Dim CurView As Autodesk.Revit.DB.View = Nothing
                 ' Views are matched by name and the loop stops at the first hit. If two views
                 ' share a name, only the first one in collector order is tagged.
-                For Each el As Element In myELements2
+                For Each el As Element In ViewElements
                     If TypeOf el Is Autodesk.Revit.DB.View Then
                         Dim TempEl As Autodesk.Revit.DB.View = TryCast(el, Autodesk.Revit.DB.View)
                         If TempEl.IsTemplate = False Then
@@ -82,10 +82,10 @@ Partial Public Class ElementTagger
                     Dim ElementsInActiveView As ICollection(Of Element) = FilteredCollect.WhereElementIsNotElementType().ToElements()
                     Dim TempView As View = CurView
                     For Each el As Element In ElementsInActiveView
-                        Dim Temp1 As New ElementViewPair
-                        Temp1.Elem = el
-                        Temp1.View = TempView
-                        AllElements.Add(Temp1)
+                        Dim NewPair As New ElementViewPair
+                        NewPair.Elem = el
+                        NewPair.View = TempView
+                        AllElements.Add(NewPair)
                     Next
                 End If
             Next
@@ -102,9 +102,9 @@ Partial Public Class ElementTagger
                 Dim ViewList As New List(Of String)
                 Dim NewCollect As New FilteredElementCollector(MyDoc)
                 Dim CatFilter As New Autodesk.Revit.DB.ElementCategoryFilter(BuiltInCategory.OST_Views)
-                Dim myELements2 As ICollection(Of Element) = NewCollect.WherePasses(CatFilter).ToElements()
+                Dim ViewElements As ICollection(Of Element) = NewCollect.WherePasses(CatFilter).ToElements()
 
-                For Each el As Element In myELements2
+                For Each el As Element In ViewElements
                     If TypeOf el Is Autodesk.Revit.DB.View Then
                         Dim TempEl As Autodesk.Revit.DB.View = TryCast(el, Autodesk.Revit.DB.View)
                         If TempEl.IsTemplate = False Then
@@ -122,7 +122,7 @@ Partial Public Class ElementTagger
                 'Select Views
                 For Each TempString As String In FinalListOftemplates
                     Dim CurView As Autodesk.Revit.DB.View = Nothing
-                    For Each el As Element In myELements2
+                    For Each el As Element In ViewElements
                         If TypeOf el Is Autodesk.Revit.DB.View Then
                             Dim TempEl As Autodesk.Revit.DB.View = TryCast(el, Autodesk.Revit.DB.View)
                             If TempEl.IsTemplate = False Then
@@ -142,10 +142,10 @@ Partial Public Class ElementTagger
                             Dim el As Element = MyDoc.GetElement(elID)
                             ' Ids that no longer resolve to an element are skipped.
                             If Not el Is Nothing Then
-                                Dim Temp1 As New ElementViewPair
-                                Temp1.Elem = el
-                                Temp1.View = TempView
-                                AllElements.Add(Temp1)
+                                Dim NewPair As New ElementViewPair
+                                NewPair.Elem = el
+                                NewPair.View = TempView
+                                AllElements.Add(NewPair)
                             End If
                         Next
                     End If
@@ -159,10 +159,10 @@ Partial Public Class ElementTagger
                 For Each elID As ElementId In MyUIDoc.Selection.GetElementIds()
                     Dim el As Element = MyDoc.GetElement(elID)
                     If Not el Is Nothing Then
-                        Dim Temp1 As New ElementViewPair
-                        Temp1.Elem = el
-                        Temp1.View = TempView
-                        AllElements.Add(Temp1)
+                        Dim NewPair As New ElementViewPair
+                        NewPair.Elem = el
+                        NewPair.View = TempView
+                        AllElements.Add(NewPair)
                     End If
                 Next
             End If
@@ -418,7 +418,7 @@ Partial Public Class ElementTagger
             Catch ex As Exception
                 ' A failure on one element is reported in a message box, and the search continues
                 ' with the next element.
-                MsgBox("Error 2f:  " & ex.Message.ToString)
+                MsgBox("Error 2f:  " & ex.Message)
             End Try
         Next
         ' Reached only when no family symbol of the category matches the stored name.

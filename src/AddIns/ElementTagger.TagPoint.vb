@@ -186,8 +186,7 @@ Partial Public Class ElementTagger
         tBB = CurrentElementViewPair.Elem.BoundingBox(CurrentElementViewPair.View)
 
         If Not tBB Is Nothing Then
-            Dim Center As XYZ = New XYZ((tBB.Max.X + tBB.Min.X) / 2, (tBB.Max.Y + tBB.Min.Y) / 2, 0)
-            MiddlePt = Center
+            MiddlePt = New XYZ((tBB.Max.X + tBB.Min.X) / 2, (tBB.Max.Y + tBB.Min.Y) / 2, 0)
         End If
 
         ' Each bounding-box mode sets the anchor Pt and two side points. LeftPt and RightPt
@@ -258,7 +257,7 @@ Partial Public Class ElementTagger
 
 
         Dim CurrGeneralTools As GeneralTools = New GeneralTools
-        Dim OffsetVector As XYZ = New XYZ
+        Dim OffsetPoint As XYZ = New XYZ
         ' Empty offset and factor strings become "0" and "1" before the implicit string-to-Double
         ' conversion; non-numeric text throws and is caught below, setting ParamX to 0.
         If CurrentTagCreationProperty.OffsetX = "" Then CurrentTagCreationProperty.OffsetX = "0"
@@ -404,9 +403,8 @@ Partial Public Class ElementTagger
                 ParamY = -ParamY
             End If
         End If
-        ' Despite its name, this holds the absolute tag point: the anchor plus the offsets, with Z
-        ' = 0.
-        OffsetVector = New XYZ((Pt.X + ParamX), (Pt.Y + ParamY), 0)
+        ' The tag point: the anchor plus the offsets, with Z = 0.
+        OffsetPoint = New XYZ((Pt.X + ParamX), (Pt.Y + ParamY), 0)
 
         If CurrentTagCreationProperty.RelativeToRotation Then
             Dim extraRotation As Double = 0
@@ -431,18 +429,16 @@ Partial Public Class ElementTagger
             ' Turning about the anchor by the element's rotation makes the offsets follow the
             ' element's axes rather than the view's.
             Dim CurTransform = Transform.CreateRotationAtPoint(XYZ.BasisZ, BoundingBoxRotation, Pt)
-            Dim NewPoint As XYZ = CurTransform.OfPoint(OffsetVector)
-            OffsetVector = NewPoint
+            OffsetPoint = CurTransform.OfPoint(OffsetPoint)
             If Not extraRotation = 0 Then
                 ' The half turn pivots on the centre of the view bounding box (the origin if there
                 ' was none), moving the point to the opposite side of the element.
                 CurTransform = Transform.CreateRotationAtPoint(XYZ.BasisZ, extraRotation, MiddlePt)
-                NewPoint = CurTransform.OfPoint(OffsetVector)
-                OffsetVector = NewPoint
+                OffsetPoint = CurTransform.OfPoint(OffsetPoint)
             End If
         End If
 
-        GetPointForTagInsertion = OffsetVector
+        GetPointForTagInsertion = OffsetPoint
 
     End Function
 
@@ -507,25 +503,25 @@ Partial Public Class ElementTagger
     End Sub
 
     ''' <summary>
-    ''' Turns a length in the chosen units into feet, even though the parameter is named FeetInput.
+    ''' Turns a length in the chosen units into feet.
     ''' Examples: 304.8 mm gives 1 ft, 1 m gives about 3.2808 ft, and 6 inches gives 0.5 ft. Unknown
     ''' unit text is treated as feet.
     ''' </summary>
-    Private Function ConvertSelectedUnitsToFeet(ByVal SelectedUnits As String, ByVal FeetInput As Double) As Double
+    Private Function ConvertSelectedUnitsToFeet(ByVal SelectedUnits As String, ByVal LengthInput As Double) As Double
         If SelectedUnits = "mm" Then
-            ConvertSelectedUnitsToFeet = FeetInput / (12 * 25.4)
+            ConvertSelectedUnitsToFeet = LengthInput / (12 * 25.4)
         ElseIf SelectedUnits = "cm" Then
-            ConvertSelectedUnitsToFeet = FeetInput / (12 * 2.54)
+            ConvertSelectedUnitsToFeet = LengthInput / (12 * 2.54)
         ElseIf SelectedUnits = "dm" Then
-            ConvertSelectedUnitsToFeet = FeetInput / (12 * 0.254)
+            ConvertSelectedUnitsToFeet = LengthInput / (12 * 0.254)
         ElseIf SelectedUnits = "m" Then
-            ConvertSelectedUnitsToFeet = FeetInput / (12 * 0.0254)
+            ConvertSelectedUnitsToFeet = LengthInput / (12 * 0.0254)
         ElseIf SelectedUnits = "ft" Then
-            ConvertSelectedUnitsToFeet = FeetInput
+            ConvertSelectedUnitsToFeet = LengthInput
         ElseIf SelectedUnits = "inches" Then
-            ConvertSelectedUnitsToFeet = FeetInput / (12)
+            ConvertSelectedUnitsToFeet = LengthInput / (12)
         Else
-            ConvertSelectedUnitsToFeet = FeetInput
+            ConvertSelectedUnitsToFeet = LengthInput
         End If
 
     End Function
@@ -540,9 +536,8 @@ Partial Public Class ElementTagger
         ' folder.
         My.Computer.FileSystem.CreateDirectory(RFToolsFilesPath)
 
-        Dim initialDirectory As String = RFToolsFilesPath
         Dim open As OpenFileDialog = New OpenFileDialog()
-        open.InitialDirectory = initialDirectory
+        open.InitialDirectory = RFToolsFilesPath
         open.AddExtension = True
         open.Title = "Open or Create"
         ' CheckFileExists is False, so the user may type a new name; the file is then created
