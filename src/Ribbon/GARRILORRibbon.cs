@@ -1143,12 +1143,12 @@ namespace Revit.GARRILOR
                 }
 
                 ButtonData documentation = new PushButtonData("Documentation", "Documentation", typeof(GARRILORRibbon).Assembly.Location, "Revit.GARRILOR.DocumentationOpen");
-                PushButton __button = SettingsPanel.AddItem(documentation) as PushButton;
-                __button.ToolTip = "Show/Hide Tools and Buttons.";
-                __button.LargeImage = LoadBitmap(Ribbon.Properties.Resources.book32);
-                __button.Image = LoadBitmap(Ribbon.Properties.Resources.RFLogo16);
+                PushButton documentationbutton = SettingsPanel.AddItem(documentation) as PushButton;
+                documentationbutton.ToolTip = "Show/Hide Tools and Buttons.";
+                documentationbutton.LargeImage = LoadBitmap(Ribbon.Properties.Resources.book32);
+                documentationbutton.Image = LoadBitmap(Ribbon.Properties.Resources.RFLogo16);
 
-                __button.SetContextualHelp(helpContext);
+                documentationbutton.SetContextualHelp(helpContext);
             }
         }
 
