@@ -823,7 +823,7 @@ namespace Revit.GARRILOR
                     OpenProjectFolder.SetContextualHelp(helpContext);
                 }
 
-                PushButton ProjectSetupButtonbutton = SharedToolsPanel.AddItem(OpenProjectFolder) as PushButton;
+                PushButton OpenProjectFolderbutton = SharedToolsPanel.AddItem(OpenProjectFolder) as PushButton;
             }
 
 
@@ -1078,13 +1078,13 @@ namespace Revit.GARRILOR
                         MergeCktsbutton.SetContextualHelp(helpContext);
                     }
 
-                    PushButton CreateHomeRunsbutton = panelschedulebuttonbutton.AddPushButton(new PushButtonData("CktNameAndRating", "SPARE Rating/Rename", FilenameNewLibrary, "Revit.GARRILOR.UpdateCktNameAndRating"));
-                    CreateHomeRunsbutton.ToolTip = "Capitalize SPARE and SPACE names in schedules and set default breaker rating to 20A.";
-                    CreateHomeRunsbutton.Image = LoadBitmap(Ribbon.Properties.Resources.RFLogo16);
-                    CreateHomeRunsbutton.LargeImage = LoadBitmap(Ribbon.Properties.Resources.RFLogo32);
+                    PushButton CktNameAndRatingbutton = panelschedulebuttonbutton.AddPushButton(new PushButtonData("CktNameAndRating", "SPARE Rating/Rename", FilenameNewLibrary, "Revit.GARRILOR.UpdateCktNameAndRating"));
+                    CktNameAndRatingbutton.ToolTip = "Capitalize SPARE and SPACE names in schedules and set default breaker rating to 20A.";
+                    CktNameAndRatingbutton.Image = LoadBitmap(Ribbon.Properties.Resources.RFLogo16);
+                    CktNameAndRatingbutton.LargeImage = LoadBitmap(Ribbon.Properties.Resources.RFLogo32);
                     if (ShowContextualHelp)
                     {
-                        CreateHomeRunsbutton.SetContextualHelp(helpContext);
+                        CktNameAndRatingbutton.SetContextualHelp(helpContext);
                     }
 
 
