@@ -1179,10 +1179,10 @@ namespace Revit.GARRILOR
         /// <remarks></remarks>
         public void CheckRibbonUpdates()
         {
-            DateTime thisdate = new DateTime();
+            DateTime serverdate = new DateTime();
             DateTime installeddate = new DateTime();
             string dLLToCheck = null;
-            string installedDLL = null;
+            string serverDLL = null;
 
             //local directory
             string ApplicationDataPath = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
@@ -1248,9 +1248,9 @@ namespace Revit.GARRILOR
                 {
                     //get the time stamp of the two files to compare
                     installeddate = System.IO.File.GetLastWriteTime(ApplicationPluginsPathRibbonUpdater);
-                    thisdate = System.IO.File.GetLastWriteTime(dirserverUpdater);
+                    serverdate = System.IO.File.GetLastWriteTime(dirserverUpdater);
 
-                    switch (DateTime.Compare(installeddate, thisdate))
+                    switch (DateTime.Compare(installeddate, serverdate))
                     {
 
                         case -1:
@@ -1281,17 +1281,17 @@ namespace Revit.GARRILOR
                     bool updaterStarted = false;
 
                     dLLToCheck = ApplicationPluginsPathRibbon + @"Contents\2016Ribbon.dll";
-                    installedDLL = tempFixPath + @"2016Ribbon.dll";
+                    serverDLL = tempFixPath + @"2016Ribbon.dll";
 
                     //get the time stamp of the two files to compare
                     installeddate = System.IO.File.GetLastWriteTime(dLLToCheck);
 
-                    if (File.Exists(installedDLL))
+                    if (File.Exists(serverDLL))
                     {
 
-                        thisdate = System.IO.File.GetLastWriteTime(installedDLL);
+                        serverdate = System.IO.File.GetLastWriteTime(serverDLL);
 
-                        switch (DateTime.Compare(installeddate, thisdate))
+                        switch (DateTime.Compare(installeddate, serverdate))
                         {
 
                             case -1:
@@ -1315,17 +1315,17 @@ namespace Revit.GARRILOR
                     if (!updaterStarted)
                     {
                         dLLToCheck = ApplicationPluginsPathRibbon + @"Contents\2016Bridge.dll";
-                        installedDLL = tempFixPath + @"2016Bridge.dll";
+                        serverDLL = tempFixPath + @"2016Bridge.dll";
 
                         //get the time stamp of the two files to compare
                         installeddate = System.IO.File.GetLastWriteTime(dLLToCheck);
 
-                        if (File.Exists(installedDLL))
+                        if (File.Exists(serverDLL))
                         {
 
-                            thisdate = System.IO.File.GetLastWriteTime(installedDLL);
+                            serverdate = System.IO.File.GetLastWriteTime(serverDLL);
 
-                            switch (DateTime.Compare(installeddate, thisdate))
+                            switch (DateTime.Compare(installeddate, serverdate))
                             {
 
                                 case -1:
