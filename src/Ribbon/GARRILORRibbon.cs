@@ -1417,8 +1417,7 @@ namespace Revit.GARRILOR
                 List<string> list1 = new List<string>();
                 LinesFromIni = System.IO.File.ReadAllLines(INIPathToRead);
 
-                System.Collections.Generic.IEnumerable<string> ienm = (System.Collections.Generic.IEnumerable<string>)LinesFromIni;
-                list1.AddRange(ienm);
+                list1.AddRange((System.Collections.Generic.IEnumerable<string>)LinesFromIni);
 
                 System.Array.Clear(LinesFromIni, 0, LinesFromIni.Length);
 
