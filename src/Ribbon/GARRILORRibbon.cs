@@ -1414,21 +1414,21 @@ namespace Revit.GARRILOR
             if (!String.IsNullOrEmpty(Microsoft.VisualBasic.FileSystem.Dir(INIPathToRead, Microsoft.VisualBasic.FileAttribute.Normal)))
             {
                 System.Array LinesFromIni = null;
-                List<string> list1 = new List<string>();
+                List<string> IniLinesList = new List<string>();
                 LinesFromIni = System.IO.File.ReadAllLines(INIPathToRead);
 
-                list1.AddRange((System.Collections.Generic.IEnumerable<string>)LinesFromIni);
+                IniLinesList.AddRange((System.Collections.Generic.IEnumerable<string>)LinesFromIni);
 
                 System.Array.Clear(LinesFromIni, 0, LinesFromIni.Length);
 
                 int i = 0;
 
-                for (i = 0; i <= list1.Count - 1; i++)
+                for (i = 0; i <= IniLinesList.Count - 1; i++)
                 {
-                    if (Microsoft.VisualBasic.Strings.InStr(list1[i], "[" + ParameterName + "]=", Microsoft.VisualBasic.CompareMethod.Binary) > 0)
+                    if (Microsoft.VisualBasic.Strings.InStr(IniLinesList[i], "[" + ParameterName + "]=", Microsoft.VisualBasic.CompareMethod.Binary) > 0)
                     {
                         //Read the value after the parameter name
-                        ValueToBeRead = Microsoft.VisualBasic.Strings.Mid(list1[i], Microsoft.VisualBasic.Strings.Len(ParameterName) + 4);
+                        ValueToBeRead = Microsoft.VisualBasic.Strings.Mid(IniLinesList[i], Microsoft.VisualBasic.Strings.Len(ParameterName) + 4);
                         break;
                     }
                 }
@@ -1450,14 +1450,14 @@ namespace Revit.GARRILOR
             //ValueToWrite is the value assigned: e.g. True
 
             System.Array LinesFromIni = null;
-            List<string> list1 = new List<string>();
+            List<string> IniLinesList = new List<string>();
 
 
 
             if (File.Exists(IniFilePath))
             {
                 LinesFromIni = System.IO.File.ReadAllLines(IniFilePath);
-                list1.AddRange(LinesFromIni as System.Collections.Generic.IEnumerable<string>);
+                IniLinesList.AddRange(LinesFromIni as System.Collections.Generic.IEnumerable<string>);
 
                 System.Array.Clear(LinesFromIni, 0, LinesFromIni.Length);
 
@@ -1465,9 +1465,9 @@ namespace Revit.GARRILOR
                 int parameterindex = 0;
                 parameterindex = -1;
 
-                for (i = 0; i <= list1.Count - 1; i++)
+                for (i = 0; i <= IniLinesList.Count - 1; i++)
                 {
-                    if (Microsoft.VisualBasic.Strings.InStr(list1[i], "[" + ParameterName + "]=", Microsoft.VisualBasic.CompareMethod.Text) > 0)
+                    if (Microsoft.VisualBasic.Strings.InStr(IniLinesList[i], "[" + ParameterName + "]=", Microsoft.VisualBasic.CompareMethod.Text) > 0)
                     {
                         parameterindex = i;
                         break;
@@ -1477,18 +1477,18 @@ namespace Revit.GARRILOR
                 if (parameterindex == -1)
                 {
                     //field not found, write a new one to the end
-                    list1.Insert(list1.Count, "[" + ParameterName + "]=" + ValueToWrite);
+                    IniLinesList.Insert(IniLinesList.Count, "[" + ParameterName + "]=" + ValueToWrite);
 
                 }
                 else
                 {
                     //found the paramater in the ini file; replace its value
-                    list1[parameterindex] = "[" + ParameterName + "]=" + (ValueToWrite);
+                    IniLinesList[parameterindex] = "[" + ParameterName + "]=" + (ValueToWrite);
                 }
 
 
 
-                LinesFromIni = list1.ToArray();
+                LinesFromIni = IniLinesList.ToArray();
                 System.Collections.Generic.IEnumerable<string> enmLinesFromIni = null;
                 enmLinesFromIni = (System.Collections.Generic.IEnumerable<string>)LinesFromIni;
                 System.IO.File.WriteAllLines(IniFilePath, enmLinesFromIni, System.Text.Encoding.Unicode);
@@ -1499,8 +1499,8 @@ namespace Revit.GARRILOR
             else
             {
                 //file does not exist; write a new one
-                list1.Add("[" + ParameterName + "]=" + ValueToWrite);
-                LinesFromIni = list1.ToArray();
+                IniLinesList.Add("[" + ParameterName + "]=" + ValueToWrite);
+                LinesFromIni = IniLinesList.ToArray();
                 System.Collections.Generic.IEnumerable<string> enmLinesFromIni = null;
                 enmLinesFromIni = (System.Collections.Generic.IEnumerable<string>)LinesFromIni;
                 System.IO.File.WriteAllLines(IniFilePath, enmLinesFromIni, System.Text.Encoding.Unicode);
