@@ -823,7 +823,7 @@ namespace Revit.GARRILOR
                     OpenProjectFolder.SetContextualHelp(helpContext);
                 }
 
-                PushButton ProjectSetupButtonbutton = SharedToolsPanel.AddItem(OpenProjectFolder) as PushButton;
+                PushButton OpenProjectFolderbutton = SharedToolsPanel.AddItem(OpenProjectFolder) as PushButton;
             }
 
 
@@ -1078,13 +1078,13 @@ namespace Revit.GARRILOR
                         MergeCktsbutton.SetContextualHelp(helpContext);
                     }
 
-                    PushButton CreateHomeRunsbutton = panelschedulebuttonbutton.AddPushButton(new PushButtonData("CktNameAndRating", "SPARE Rating/Rename", FilenameNewLibrary, "Revit.GARRILOR.UpdateCktNameAndRating"));
-                    CreateHomeRunsbutton.ToolTip = "Capitalize SPARE and SPACE names in schedules and set default breaker rating to 20A.";
-                    CreateHomeRunsbutton.Image = LoadBitmap(Ribbon.Properties.Resources.RFLogo16);
-                    CreateHomeRunsbutton.LargeImage = LoadBitmap(Ribbon.Properties.Resources.RFLogo32);
+                    PushButton CktNameAndRatingbutton = panelschedulebuttonbutton.AddPushButton(new PushButtonData("CktNameAndRating", "SPARE Rating/Rename", FilenameNewLibrary, "Revit.GARRILOR.UpdateCktNameAndRating"));
+                    CktNameAndRatingbutton.ToolTip = "Capitalize SPARE and SPACE names in schedules and set default breaker rating to 20A.";
+                    CktNameAndRatingbutton.Image = LoadBitmap(Ribbon.Properties.Resources.RFLogo16);
+                    CktNameAndRatingbutton.LargeImage = LoadBitmap(Ribbon.Properties.Resources.RFLogo32);
                     if (ShowContextualHelp)
                     {
-                        CreateHomeRunsbutton.SetContextualHelp(helpContext);
+                        CktNameAndRatingbutton.SetContextualHelp(helpContext);
                     }
 
 
@@ -1143,12 +1143,12 @@ namespace Revit.GARRILOR
                 }
 
                 ButtonData documentation = new PushButtonData("Documentation", "Documentation", typeof(GARRILORRibbon).Assembly.Location, "Revit.GARRILOR.DocumentationOpen");
-                PushButton __button = SettingsPanel.AddItem(documentation) as PushButton;
-                __button.ToolTip = "Show/Hide Tools and Buttons.";
-                __button.LargeImage = LoadBitmap(Ribbon.Properties.Resources.book32);
-                __button.Image = LoadBitmap(Ribbon.Properties.Resources.RFLogo16);
+                PushButton documentationbutton = SettingsPanel.AddItem(documentation) as PushButton;
+                documentationbutton.ToolTip = "Show/Hide Tools and Buttons.";
+                documentationbutton.LargeImage = LoadBitmap(Ribbon.Properties.Resources.book32);
+                documentationbutton.Image = LoadBitmap(Ribbon.Properties.Resources.RFLogo16);
 
-                __button.SetContextualHelp(helpContext);
+                documentationbutton.SetContextualHelp(helpContext);
             }
         }
 
@@ -1179,10 +1179,10 @@ namespace Revit.GARRILOR
         /// <remarks></remarks>
         public void CheckRibbonUpdates()
         {
-            DateTime thisdate = new DateTime();
+            DateTime serverdate = new DateTime();
             DateTime installeddate = new DateTime();
             string dLLToCheck = null;
-            string installedDLL = null;
+            string serverDLL = null;
 
             //local directory
             string ApplicationDataPath = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
@@ -1248,9 +1248,9 @@ namespace Revit.GARRILOR
                 {
                     //get the time stamp of the two files to compare
                     installeddate = System.IO.File.GetLastWriteTime(ApplicationPluginsPathRibbonUpdater);
-                    thisdate = System.IO.File.GetLastWriteTime(dirserverUpdater);
+                    serverdate = System.IO.File.GetLastWriteTime(dirserverUpdater);
 
-                    switch (DateTime.Compare(installeddate, thisdate))
+                    switch (DateTime.Compare(installeddate, serverdate))
                     {
 
                         case -1:
@@ -1281,17 +1281,17 @@ namespace Revit.GARRILOR
                     bool updaterStarted = false;
 
                     dLLToCheck = ApplicationPluginsPathRibbon + @"Contents\2016Ribbon.dll";
-                    installedDLL = tempFixPath + @"2016Ribbon.dll";
+                    serverDLL = tempFixPath + @"2016Ribbon.dll";
 
                     //get the time stamp of the two files to compare
                     installeddate = System.IO.File.GetLastWriteTime(dLLToCheck);
 
-                    if (File.Exists(installedDLL))
+                    if (File.Exists(serverDLL))
                     {
 
-                        thisdate = System.IO.File.GetLastWriteTime(installedDLL);
+                        serverdate = System.IO.File.GetLastWriteTime(serverDLL);
 
-                        switch (DateTime.Compare(installeddate, thisdate))
+                        switch (DateTime.Compare(installeddate, serverdate))
                         {
 
                             case -1:
@@ -1315,17 +1315,17 @@ namespace Revit.GARRILOR
                     if (!updaterStarted)
                     {
                         dLLToCheck = ApplicationPluginsPathRibbon + @"Contents\2016Bridge.dll";
-                        installedDLL = tempFixPath + @"2016Bridge.dll";
+                        serverDLL = tempFixPath + @"2016Bridge.dll";
 
                         //get the time stamp of the two files to compare
                         installeddate = System.IO.File.GetLastWriteTime(dLLToCheck);
 
-                        if (File.Exists(installedDLL))
+                        if (File.Exists(serverDLL))
                         {
 
-                            thisdate = System.IO.File.GetLastWriteTime(installedDLL);
+                            serverdate = System.IO.File.GetLastWriteTime(serverDLL);
 
-                            switch (DateTime.Compare(installeddate, thisdate))
+                            switch (DateTime.Compare(installeddate, serverdate))
                             {
 
                                 case -1:
@@ -1414,22 +1414,21 @@ namespace Revit.GARRILOR
             if (!String.IsNullOrEmpty(Microsoft.VisualBasic.FileSystem.Dir(INIPathToRead, Microsoft.VisualBasic.FileAttribute.Normal)))
             {
                 System.Array LinesFromIni = null;
-                List<string> list1 = new List<string>();
+                List<string> IniLinesList = new List<string>();
                 LinesFromIni = System.IO.File.ReadAllLines(INIPathToRead);
 
-                System.Collections.Generic.IEnumerable<string> ienm = (System.Collections.Generic.IEnumerable<string>)LinesFromIni;
-                list1.AddRange(ienm);
+                IniLinesList.AddRange((System.Collections.Generic.IEnumerable<string>)LinesFromIni);
 
                 System.Array.Clear(LinesFromIni, 0, LinesFromIni.Length);
 
                 int i = 0;
 
-                for (i = 0; i <= list1.Count - 1; i++)
+                for (i = 0; i <= IniLinesList.Count - 1; i++)
                 {
-                    if (Microsoft.VisualBasic.Strings.InStr(list1[i], "[" + ParameterName + "]=", Microsoft.VisualBasic.CompareMethod.Binary) > 0)
+                    if (Microsoft.VisualBasic.Strings.InStr(IniLinesList[i], "[" + ParameterName + "]=", Microsoft.VisualBasic.CompareMethod.Binary) > 0)
                     {
                         //Read the value after the parameter name
-                        ValueToBeRead = Microsoft.VisualBasic.Strings.Mid(list1[i], Microsoft.VisualBasic.Strings.Len(ParameterName) + 4);
+                        ValueToBeRead = Microsoft.VisualBasic.Strings.Mid(IniLinesList[i], Microsoft.VisualBasic.Strings.Len(ParameterName) + 4);
                         break;
                     }
                 }
@@ -1451,14 +1450,14 @@ namespace Revit.GARRILOR
             //ValueToWrite is the value assigned: e.g. True
 
             System.Array LinesFromIni = null;
-            List<string> list1 = new List<string>();
+            List<string> IniLinesList = new List<string>();
 
 
 
             if (File.Exists(IniFilePath))
             {
                 LinesFromIni = System.IO.File.ReadAllLines(IniFilePath);
-                list1.AddRange(LinesFromIni as System.Collections.Generic.IEnumerable<string>);
+                IniLinesList.AddRange(LinesFromIni as System.Collections.Generic.IEnumerable<string>);
 
                 System.Array.Clear(LinesFromIni, 0, LinesFromIni.Length);
 
@@ -1466,9 +1465,9 @@ namespace Revit.GARRILOR
                 int parameterindex = 0;
                 parameterindex = -1;
 
-                for (i = 0; i <= list1.Count - 1; i++)
+                for (i = 0; i <= IniLinesList.Count - 1; i++)
                 {
-                    if (Microsoft.VisualBasic.Strings.InStr(list1[i], "[" + ParameterName + "]=", Microsoft.VisualBasic.CompareMethod.Text) > 0)
+                    if (Microsoft.VisualBasic.Strings.InStr(IniLinesList[i], "[" + ParameterName + "]=", Microsoft.VisualBasic.CompareMethod.Text) > 0)
                     {
                         parameterindex = i;
                         break;
@@ -1478,18 +1477,18 @@ namespace Revit.GARRILOR
                 if (parameterindex == -1)
                 {
                     //field not found, write a new one to the end
-                    list1.Insert(list1.Count, "[" + ParameterName + "]=" + ValueToWrite);
+                    IniLinesList.Insert(IniLinesList.Count, "[" + ParameterName + "]=" + ValueToWrite);
 
                 }
                 else
                 {
                     //found the paramater in the ini file; replace its value
-                    list1[parameterindex] = "[" + ParameterName + "]=" + (ValueToWrite);
+                    IniLinesList[parameterindex] = "[" + ParameterName + "]=" + (ValueToWrite);
                 }
 
 
 
-                LinesFromIni = list1.ToArray();
+                LinesFromIni = IniLinesList.ToArray();
                 System.Collections.Generic.IEnumerable<string> enmLinesFromIni = null;
                 enmLinesFromIni = (System.Collections.Generic.IEnumerable<string>)LinesFromIni;
                 System.IO.File.WriteAllLines(IniFilePath, enmLinesFromIni, System.Text.Encoding.Unicode);
@@ -1500,8 +1499,8 @@ namespace Revit.GARRILOR
             else
             {
                 //file does not exist; write a new one
-                list1.Add("[" + ParameterName + "]=" + ValueToWrite);
-                LinesFromIni = list1.ToArray();
+                IniLinesList.Add("[" + ParameterName + "]=" + ValueToWrite);
+                LinesFromIni = IniLinesList.ToArray();
                 System.Collections.Generic.IEnumerable<string> enmLinesFromIni = null;
                 enmLinesFromIni = (System.Collections.Generic.IEnumerable<string>)LinesFromIni;
                 System.IO.File.WriteAllLines(IniFilePath, enmLinesFromIni, System.Text.Encoding.Unicode);
