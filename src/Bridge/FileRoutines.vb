@@ -31,8 +31,6 @@ Public Module FileRoutines
             End If
         Next
 
-        GetValueFromUpdateIni = GetValueFromUpdateIni
-
     End Function
 
     Public Function FileInUse(ByVal sFile As String) As Boolean
