@@ -224,8 +224,6 @@ TryAgain:
             Me.Dispatcher.BeginInvoke(New UpdateUIDelegate(AddressOf UpdateUI))
         Else
             Try
-                Dim Year As String = VersionYear
-
                 If File.Exists(PerUserAddinFolder & "LorvoVex" & VersionYear & ".addin") Then
                     InstallDir = PerUserInstallFolder
                 Else
