@@ -60,32 +60,32 @@ Class MainWindow
     End Sub
 
     Private Sub RotateStory()
-        Dim myineRotation As AxisAngleRotation3D
+        Dim myRotation As AxisAngleRotation3D
         Dim ModelCol As Visual3DCollection
         ModelCol = MainViewport3D.Children
-        myineRotation = myAngleRotation
+        myRotation = myAngleRotation
         For Each ModelVis3D As Object In ModelCol
             If ModelVis3D.GetType Is GetType(ModelVisual3D) Then
                 Dim myVis3D As ModelVisual3D = ModelVis3D
                 Dim myRotate3D As New RotateTransform3D
                 Dim myStory As Storyboard
-                Dim myDAinimation As DoubleAnimation
+                Dim myAnimation As DoubleAnimation
 
-                myineRotation.Axis = New Vector3D(0, 1, 0)
+                myRotation.Axis = New Vector3D(0, 1, 0)
                 myRotate3D = New RotateTransform3D
-                myRotate3D.Rotation = myineRotation
+                myRotate3D.Rotation = myRotation
                 myVis3D.Transform = myRotate3D
-                myDAinimation = New DoubleAnimation
-                myDAinimation.From = myineRotation.Angle + 360
-                myDAinimation.To = myineRotation.Angle
-                myDAinimation.AutoReverse = False
-                myDAinimation.RepeatBehavior = RepeatBehavior.Forever
-                myDAinimation.Duration = New Duration(TimeSpan.FromSeconds(10))
+                myAnimation = New DoubleAnimation
+                myAnimation.From = myRotation.Angle + 360
+                myAnimation.To = myRotation.Angle
+                myAnimation.AutoReverse = False
+                myAnimation.RepeatBehavior = RepeatBehavior.Forever
+                myAnimation.Duration = New Duration(TimeSpan.FromSeconds(10))
 
                 myStory = New Storyboard
-                myStory.Children.Add(myDAinimation)
-                Storyboard.SetTargetName(myDAinimation, "myAngleRotation")
-                Storyboard.SetTargetProperty(myDAinimation, New PropertyPath(AxisAngleRotation3D.AngleProperty))
+                myStory.Children.Add(myAnimation)
+                Storyboard.SetTargetName(myAnimation, "myAngleRotation")
+                Storyboard.SetTargetProperty(myAnimation, New PropertyPath(AxisAngleRotation3D.AngleProperty))
                 myStory.Begin(Me)
             End If
         Next
