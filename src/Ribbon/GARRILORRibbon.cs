@@ -149,21 +149,21 @@ namespace Revit.GARRILOR
                     //***LATEST INSTALLED FILES ***
 
                     //read the installed versions from the ini file
-                    CurrentParameterXfmrVersion = FileRoutines.GetValueFromUpdateIni("2016ParameterXfmr", UpdateIniPath); ;
-                    CurrentAddinsVersion = FileRoutines.GetValueFromUpdateIni("2016AddIns", UpdateIniPath); ;
-                    CurrentLibraryBridgeVersion = FileRoutines.GetValueFromUpdateIni("2016Bridge", UpdateIniPath); ;
-                    CurrentLibraryFormGVersion = FileRoutines.GetValueFromUpdateIni("2016FormGraph", UpdateIniPath); ;
-                    CurrentRibbonVersion = FileRoutines.GetValueFromUpdateIni("2016Ribbon", UpdateIniPath); ;
+                    CurrentParameterXfmrVersion = FileRoutines.GetValueFromUpdateIni("2016ParameterXfmr", UpdateIniPath);
+                    CurrentAddinsVersion = FileRoutines.GetValueFromUpdateIni("2016AddIns", UpdateIniPath);
+                    CurrentLibraryBridgeVersion = FileRoutines.GetValueFromUpdateIni("2016Bridge", UpdateIniPath);
+                    CurrentLibraryFormGVersion = FileRoutines.GetValueFromUpdateIni("2016FormGraph", UpdateIniPath);
+                    CurrentRibbonVersion = FileRoutines.GetValueFromUpdateIni("2016Ribbon", UpdateIniPath);
                 }
                 else
                 {
                     //create the ini with the defaults set
                     FileRoutines.CreateNewUpdateIni();
-                    CurrentParameterXfmrVersion = FileRoutines.GetValueFromUpdateIni("2016ParameterXfmr", UpdateIniPath); ;
-                    CurrentAddinsVersion = FileRoutines.GetValueFromUpdateIni("2016AddIns", UpdateIniPath); ;
-                    CurrentLibraryBridgeVersion = FileRoutines.GetValueFromUpdateIni("2016Bridge", UpdateIniPath); ;
-                    CurrentLibraryFormGVersion = FileRoutines.GetValueFromUpdateIni("2016FormGraph", UpdateIniPath); ;
-                    CurrentRibbonVersion = FileRoutines.GetValueFromUpdateIni("2016Ribbon", UpdateIniPath); ;
+                    CurrentParameterXfmrVersion = FileRoutines.GetValueFromUpdateIni("2016ParameterXfmr", UpdateIniPath);
+                    CurrentAddinsVersion = FileRoutines.GetValueFromUpdateIni("2016AddIns", UpdateIniPath);
+                    CurrentLibraryBridgeVersion = FileRoutines.GetValueFromUpdateIni("2016Bridge", UpdateIniPath);
+                    CurrentLibraryFormGVersion = FileRoutines.GetValueFromUpdateIni("2016FormGraph", UpdateIniPath);
+                    CurrentRibbonVersion = FileRoutines.GetValueFromUpdateIni("2016Ribbon", UpdateIniPath);
                 }
 
 
@@ -188,11 +188,11 @@ namespace Revit.GARRILOR
                 if (File.Exists(WebUpdateIniPath))
                 {
                     //read the published versions from the ini file
-                    LatestParameterXfmrVersion = FileRoutines.GetValueFromUpdateIni("2016ParameterXfmr", WebUpdateIniPath); ;
-                    LatestAddinsVersion = FileRoutines.GetValueFromUpdateIni("2016AddIns", WebUpdateIniPath); ;
-                    LatestLibraryBridgeVersion = FileRoutines.GetValueFromUpdateIni("2016Bridge", WebUpdateIniPath); ;
-                    LatestLibraryFormGVersion = FileRoutines.GetValueFromUpdateIni("2016FormGraph", WebUpdateIniPath); ;
-                    LatestRibbonVersion = FileRoutines.GetValueFromUpdateIni("2016Ribbon", WebUpdateIniPath); ;
+                    LatestParameterXfmrVersion = FileRoutines.GetValueFromUpdateIni("2016ParameterXfmr", WebUpdateIniPath);
+                    LatestAddinsVersion = FileRoutines.GetValueFromUpdateIni("2016AddIns", WebUpdateIniPath);
+                    LatestLibraryBridgeVersion = FileRoutines.GetValueFromUpdateIni("2016Bridge", WebUpdateIniPath);
+                    LatestLibraryFormGVersion = FileRoutines.GetValueFromUpdateIni("2016FormGraph", WebUpdateIniPath);
+                    LatestRibbonVersion = FileRoutines.GetValueFromUpdateIni("2016Ribbon", WebUpdateIniPath);
                 }
                 else
                 {
